@@ -140,6 +140,10 @@ Public Class F_Block
         grdBlock.Columns(19).HeaderText = ""
         grdBlock.Columns(20).HeaderText = ""
     End Sub
+
+    Private Sub tsRefresh_Click(sender As Object, e As EventArgs) Handles tsRefresh.Click
+        Refresh_Load()
+    End Sub
 #End Region
 
 #Region "Поиск блоков"
