@@ -61,7 +61,7 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
 
         Public Overrides Function GetHashCode() As Integer
-            Return X.GetHashCode() Xor (Y.GetHashCode() * 31) Xor (Z.GetHashCode() * 961)
+            Return (X, Y, Z).GetHashCode()
         End Function
 
         ''' <summary>"(x,y,z)" with '.' decimals.</summary>

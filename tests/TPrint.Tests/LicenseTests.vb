@@ -40,6 +40,37 @@ Public Class LicenseTests
         Assert.False(LicenseVerifier.IsLicenseValid())
     End Sub
 
+    Private Function RunTest(ByRef message As String) As Boolean
+        Dim editor = Cad.Open("").Editor
+        Dim result As Boolean
+        message = Cad.Output(Sub() result = LicenseManager.RunTest(editor))
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub Manager_WithoutCacheOrServer_AsksForAConnection()
+        Dim message As String = Nothing
+        Assert.False(RunTest(message))
+        Assert.Contains("Требуется подключение к интернету", message)
+    End Sub
+
+    <Fact>
+    Public Sub Manager_RefusesACacheWhoseSignatureFails()
+        WriteCache("license_cache.dat", SignedLooking())
+        Dim message As String = Nothing
+        Assert.False(RunTest(message))
+        Assert.Contains("Проверка локальной копии", message)
+        Assert.DoesNotContain("Оффлайн-режим", message)
+    End Sub
+
+    <Fact>
+    Public Sub Manager_ReportsAMalformedCache()
+        WriteCache("license_cache.dat", "not json")
+        Dim message As String = Nothing
+        Assert.False(RunTest(message))
+        Assert.Contains("Критическая ошибка", message)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)
         If IO.Directory.Exists(config) Then IO.Directory.Delete(config, True)
