@@ -509,7 +509,6 @@ Partial Class UC_Montaj
         '
         DataGridViewCellStyle4.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.grdBD.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
-        Me.grdBD.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdBD.BackgroundColor = System.Drawing.Color.DimGray
         DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle5.BackColor = System.Drawing.Color.DimGray
@@ -602,7 +601,6 @@ Partial Class UC_Montaj
         '
         'grdStable
         '
-        Me.grdStable.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.DisplayedCells
         Me.grdStable.BackgroundColor = System.Drawing.Color.White
         DataGridViewCellStyle6.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle6.BackColor = System.Drawing.SystemColors.Control
@@ -614,6 +612,7 @@ Partial Class UC_Montaj
         Me.grdStable.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle6
         Me.grdStable.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.grdStable.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colSname, Me.colSX, Me.colSY, Me.colSZ, Me.colSS, Me.colSA1, Me.colSA2, Me.colSlayer, Me.colSnaimen, Me.colSobozn, Me.colSmass, Me.colSizm, Me.colSdiam, Me.colStip, Me.colSvisibl, Me.colSdlina, Me.colSmirror, Me.colSid, Me.colSind})
+        Me.grdStable.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.DisplayedCells
         Me.grdStable.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdStable.Enabled = False
         Me.grdStable.Location = New System.Drawing.Point(3, 312)

@@ -193,9 +193,10 @@ Public Class UC_Montaj
     Private Sub UC_Montaj_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'Проверяем наличие файла и если его нет — увы. не обессудьте, сами создадим
-        If Not IO.File.Exists(dbPath) Then
-            ' The database is copied from the embedded resource only when the file is missing; an
-            ' existing file is never overwritten.
+        If Not IO.File.Exists(dbPath) OrElse FileLen(dbPath) = 0 Then
+            ' The database is copied from the embedded resource only when the file is missing, or
+            ' empty because a grid opened it before this Load (Mono binds hidden grids first); a
+            ' filled file is never overwritten.
             My.Computer.FileSystem.WriteAllBytes(dbPath, My.Resources.TRex_bd, False)
         End If
 

@@ -50,10 +50,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Return doc
         End Function
 
-        ''' <summary>Closes every drawing (between tests).</summary>
+        ''' <summary>Closes every drawing and forgets the handlers (between tests).</summary>
         Friend Sub CloseAll()
             documents.Clear()
             active = Nothing
+            DocumentActivatedEvent = Nothing
         End Sub
     End Class
 
