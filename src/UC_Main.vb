@@ -256,7 +256,7 @@ Public Class UC_Main
         txtAngle.Text = wVP.TwistAngle * 180 / 3.141592653589793
     End Sub
 
-    Private Sub cmbPrint_TextChanged(sender As Object, e As EventArgs) Handles cmbPrint.TextChanged
+    Private Sub cmbPrint_TextChanged(sender As Object, e As EventArgs) Handles cmbPrint.TextChanged, cmbPrint.SelectedIndexChanged
         ' Any error is skipped, such as a device that rejects the stored media. The format list
         ' then holds only what was added before the failure.
         On Error Resume Next

@@ -147,8 +147,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
+        ''' <summary>A sheet without a tab order goes after the others.</summary>
         Public Sub AddToLayoutDictionary(db As Database, blockTableRecordId As ObjectId)
             If Me.Db Is Nothing Then db.Add(Me, db.Layouts) Else db.Layouts.SetAt(_LayoutName, ObjectId)
+            If _TabOrder = 0 AndAlso Not _ModelType Then _TabOrder = db.Layouts.Count - 1
             _BlockTableRecordId = blockTableRecordId
             CType(blockTableRecordId.Resolve(), BlockTableRecord)._LayoutId = ObjectId
         End Sub

@@ -66,6 +66,11 @@ Friend Module Cad
         Return control
     End Function
 
+    ''' <summary>Raises a control's event the way Windows Forms does, through its protected OnXxx method.</summary>
+    Friend Sub Raise(control As Control, onEvent As String, e As EventArgs)
+        control.GetType().GetMethods(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).First(Function(m) m.Name = onEvent AndAlso m.GetParameters().Length = 1).Invoke(control, {e})
+    End Sub
+
     Friend Sub CloseWindows()
         For Each window In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             window.Dispose()
