@@ -144,7 +144,6 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Enum PromptStatus
         OK = 5100
-        None = 5000
         Cancel = -5002
         [Error] = -5001
     End Enum

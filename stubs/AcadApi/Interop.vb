@@ -46,15 +46,15 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
 
-        Public ReadOnly Property Blocks As AcadBlocks
+        Public ReadOnly Property Blocks As AcadTable(Of AcadBlock)
             Get
-                Return New AcadBlocks(Doc.Db.BlockTable)
+                Return New AcadTable(Of AcadBlock)(Doc.Db.BlockTable)
             End Get
         End Property
 
-        Public ReadOnly Property Layers As AcadLayers
+        Public ReadOnly Property Layers As AcadTable(Of AcadLayer)
             Get
-                Return New AcadLayers(Doc.Db.LayerTable)
+                Return New AcadTable(Of AcadLayer)(Doc.Db.LayerTable)
             End Get
         End Property
 
@@ -211,7 +211,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
     End Enum
 
     Public Enum AcActiveSpace
-        acPaperSpace = 0
         acModelSpace = 1
     End Enum
 
@@ -232,6 +231,8 @@ Namespace Autodesk.AutoCAD.Interop.Common
             If TypeOf obj Is DBPoint Then Return New AcadPoint(obj)
             If TypeOf obj Is Polyline Then Return New AcadLWPolyline(obj)
             If TypeOf obj Is MLeader Then Return New AcadMLeader(obj)
+            If TypeOf obj Is BlockTableRecord Then Return New AcadBlock(obj)
+            If TypeOf obj Is LayerTableRecord Then Return New AcadLayer(obj)
             If TypeOf obj Is Entity Then Return New AcadEntity(obj)
             Return New AcadObject(obj)
         End Function
@@ -433,24 +434,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
         End Property
     End Class
 
-    Public Class AcadBlocks
-        Private ReadOnly table As SymbolTable
-
-        Friend Sub New(table As SymbolTable)
-            Me.table = table
-        End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return table.Records.Where(Function(r) r.IsValid).Count()
-            End Get
-        End Property
-
-        Public Function Item(index As Object) As AcadBlock
-            Return New AcadBlock(table.Records.Where(Function(r) r.IsValid)(CInt(index)).Resolve())
-        End Function
-    End Class
-
     Public Class AcadLayer
         Inherits AcadObject
 
@@ -465,21 +448,22 @@ Namespace Autodesk.AutoCAD.Interop.Common
         End Property
     End Class
 
-    Public Class AcadLayers
-        Private ReadOnly table As SymbolTable
+    ''' <summary>The drawing's blocks or layers, walked by index 0 to Count - 1.</summary>
+    Public Class AcadTable(Of TItem As AcadObject)
+        Private ReadOnly records As List(Of ObjectId)
 
         Friend Sub New(table As SymbolTable)
-            Me.table = table
+            records = table.Records.Where(Function(r) r.IsValid).ToList()
         End Sub
 
         Public ReadOnly Property Count As Integer
             Get
-                Return table.Records.Where(Function(r) r.IsValid).Count()
+                Return records.Count
             End Get
         End Property
 
-        Public Function Item(index As Object) As AcadLayer
-            Return New AcadLayer(table.Records.Where(Function(r) r.IsValid)(CInt(index)).Resolve())
+        Public Function Item(index As Object) As TItem
+            Return AcadObject.Wrap(records(CInt(index)).Resolve())
         End Function
     End Class
 

@@ -2,7 +2,6 @@
 Namespace Autodesk.AutoCAD.Runtime
 
     Public Enum CommandFlags
-        Modal = 0
         UsePickSet = 2
         Session = &H200000
     End Enum

@@ -20,6 +20,13 @@ Public Class CadModulTests
         Return insert.DynamicBlockReferencePropertyCollection.ToDictionary(Function(p) p.PropertyName, Function(p) p.Value)
     End Function
 
+    ''' <summary>The 17 columns of the node grid that ListSelectedBlockNames fills and InsertBlocksFromGrid reads.</summary>
+    Private Sub NodeColumns()
+        For i = 0 To 16
+            grid.Columns.Add("c" & i, "c" & i)
+        Next
+    End Sub
+
     <Fact>
     Public Sub Copylayout_CopiesSettingsAndSheet_AddsARow_AndMakesItCurrent()
         grid.AllowUserToAddRows = False
@@ -80,9 +87,7 @@ Public Class CadModulTests
 
     <Fact>
     Public Sub ListSelectedBlockNames_ListsInsertsFromTheBasePoint_AndACancelKeepsTheRows()
-        For i = 0 To 16
-            grid.Columns.Add("c" & i, "c" & i)
-        Next
+        NodeColumns()
         Cad.Answer("1280 1281 1230", "900,0")
         CadModul.ListSelectedBlockNames(grid)
         Assert.Equal(2, grid.RowCount - 1)
@@ -99,9 +104,7 @@ Public Class CadModulTests
 
     <Fact>
     Public Sub InsertBlocksFromGrid_TurnsTheOffsetsByThePickedAngle_AndReportsBadRows()
-        For i = 0 To 16
-            grid.Columns.Add("c" & i, "c" & i)
-        Next
+        NodeColumns()
         grid.Rows.Add("Задвижка 30ч39р", 10, 0, 0, 1, 90, 30, "Трубы", "Задвижка Ду80", "30ч39р", "20", "шт", 80, "Задвижка", "Закрыта", "abc", "2")
         grid.Rows.Add("Нет такого", 0, 0, 0, 1, 0, 0, "0")
         Cad.Answer("100,100", "100,200")

@@ -36,6 +36,13 @@ Public Class FormModulTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GenerateString_IsOfLettersAndDigits_WithinTheLengths()
+        Dim text = FormModul.GenerateString(5, 9)
+        Assert.InRange(text.Length, 5, 8)
+        Assert.Matches("^[a-zA-Z0-9]+$", text)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         SQLiteConnection.ClearAllPools()
         IO.File.Delete(dbPath)
