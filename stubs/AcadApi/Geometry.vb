@@ -122,12 +122,12 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
     End Structure
 
+    ''' <summary>A plane through origin; angles on it only need its normal.</summary>
     Public NotInheritable Class Plane
-        Friend ReadOnly Origin As Point3d
         Friend ReadOnly Normal As Vector3d
 
         Public Sub New(origin As Point3d, normal As Vector3d)
-            Me.Origin = origin : Me.Normal = normal
+            Me.Normal = normal
         End Sub
     End Class
 

@@ -31,6 +31,12 @@ Public Class CommandsTests
     End Sub
 
     <Fact>
+    Public Sub F_Print_BehindTPrintsCheck_IsTheSheetEditor()
+        Dim print = Cad.Shown(New F_Print())
+        Assert.Equal({"Model", "Лист1", "Лист2"}, print.ucMain.grdLayout.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(1).Value))
+    End Sub
+
+    <Fact>
     Public Sub LEdit_And_FMT_OpenTheirWindows()
         Cad.Run("LEdit")
         Dim palette = Windows(Of Form)().Single(Function(f) f.Text = "Редактор листов")
