@@ -10,6 +10,8 @@ Public Class UC_Montaj
     Private ReadOnly dbPath As String = IO.Path.Combine(My.Application.Info.DirectoryPath, dbFileName)
     ' Массив GroupBox'ов панели элементов
     Private groupBoxes As GroupBox()
+    ' Mono's WinForms raises some grid events otherwise than .NET; the handlers adapt only there
+    Private Shared ReadOnly onMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
 
     ''' <summary>
     ''' _objectId is stored even when the block has no readable attributes. Later attribute edits
@@ -193,10 +195,9 @@ Public Class UC_Montaj
     Private Sub UC_Montaj_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         'Проверяем наличие файла и если его нет — увы. не обессудьте, сами создадим
-        If Not IO.File.Exists(dbPath) OrElse FileLen(dbPath) = 0 Then
-            ' The database is copied from the embedded resource only when the file is missing, or
-            ' empty because a grid opened it before this Load (Mono binds hidden grids first); a
-            ' filled file is never overwritten.
+        If Not IO.File.Exists(dbPath) Then
+            ' The database is copied from the embedded resource only when the file is missing; an
+            ' existing file is never overwritten.
             My.Computer.FileSystem.WriteAllBytes(dbPath, My.Resources.TRex_bd, False)
         End If
 
@@ -749,6 +750,25 @@ Public Class UC_Montaj
         bulkDeleteConfirmed = False
     End Sub
 
+    ' Mono removes the selected rows on Delete without raising UserDeletingRow: it is raised here
+    ' first, as .NET does, and a refused row leaves the selection that Mono then removes.
+    Private Sub grd_DeleteKey(sender As Object, e As KeyEventArgs) Handles grdBD.KeyDown, grdStable.KeyDown
+        If Not onMono OrElse e.KeyCode <> Keys.Delete Then Exit Sub
+        Dim grid As DataGridView = CType(sender, DataGridView)
+        Dim refused As New List(Of DataGridViewRow)
+        For Each row As DataGridViewRow In grid.SelectedRows
+            If row.IsNewRow Then Continue For
+            Dim args As New DataGridViewRowCancelEventArgs(row)
+            GetType(DataGridView).InvokeMember("OnUserDeletingRow",
+                                               Reflection.BindingFlags.InvokeMethod Or
+                                               Reflection.BindingFlags.Instance Or
+                                               Reflection.BindingFlags.NonPublic,
+                                               Nothing, grid, New Object() {args})
+            If args.Cancel Then refused.Add(row)
+        Next
+        refused.ForEach(Sub(row) row.Selected = False)
+    End Sub
+
     Private Sub grdSetting_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles grdSetting.DataError
         ' This swallows cell errors, such as a saved layer or block name missing from the combo
         ' list of the current drawing, instead of letting the grid show its error dialog.
@@ -995,6 +1015,14 @@ Public Class UC_Montaj
 
     End Sub
 
+    ' Mono raises CellEndEdit while a new row is still the new-row line, whose cells read Nothing:
+    ' the value typed there is kept from CellValidating, which Mono raises just before.
+    Private newRowValue As Object
+
+    Private Sub grdStable_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles grdStable.CellValidating
+        newRowValue = e.FormattedValue
+    End Sub
+
     Private Sub grdStable_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles grdStable.CellEndEdit
 
         Dim connection As New SQLiteConnection($"Data Source={dbPath};Version=3;")
@@ -1013,7 +1041,7 @@ Public Class UC_Montaj
             Dim columnNameSQL As String = Replace(grdStable.Columns(grdStable.CurrentCell.ColumnIndex).Name, "colS", "")
 
             ' Получаем новое значение измененной ячейки
-            Dim newValue As Object = grdStable.CurrentCell.Value
+            Dim newValue As Object = If(onMono AndAlso e.RowIndex = grdStable.NewRowIndex, newRowValue, grdStable.CurrentCell.Value)
 
             ' Проверяем, существует ли Id в строке или нет
             If (columnName Is Nothing OrElse DBNull.Value.Equals(columnName)) OrElse columnName.ToString = "" Then
@@ -1081,7 +1109,7 @@ Public Class UC_Montaj
         Dim transaction As SQLiteTransaction = connection.BeginTransaction()
         Try
             ' Получаем строку, содержащую удаляемый ряд
-            Dim row As DataGridViewRow = grdStable.Rows(grdStable.CurrentCell.RowIndex)
+            Dim row As DataGridViewRow = e.Row
 
             ' Получаем ID удаляемой строки
             Dim columnName As Object = row.Cells("colSid").Value
@@ -1223,6 +1251,8 @@ Public Class UC_Montaj
     End Sub
 
     Private Sub grdStable_SelectionChanged(sender As Object, e As EventArgs) Handles grdStable.SelectionChanged
+        ' Mono raises this while the control is created, before Load has written the catalogue
+        If groupBoxes Is Nothing Then Exit Sub
         Try
             ' colStip holds the element type of the row. DBNull clears the list. An unset cell is
             ' not DBNull, so it queries with an empty type and gets an empty list.

@@ -23,8 +23,9 @@ Public Class ResourcesTests
         Cad.Open()
         SQLiteConnection.ClearAllPools()
         IO.File.Delete(seed)
-        Using New Dialogs()
+        Using dialogs As New Dialogs()
             Cad.Shown(New UC_Montaj())
+            Assert.Empty(dialogs.Texts)
         End Using
         Using connection As New SQLiteConnection($"Data Source={seed};Version=3;")
             connection.Open()

@@ -50,12 +50,13 @@ Public Class UC_MontajTests
         Cad.Raise(control, "OnKeyDown", New KeyEventArgs(keys))
     End Sub
 
-    ''' <summary>The user deletes the row: the grid asks its UserDeletingRow handler, then removes the row unless cancelled.</summary>
-    Private Sub Delete(grid As DataGridView, row As Integer)
-        grid.CurrentCell = grid.Rows(row).Cells(1)
-        Dim e As New DataGridViewRowCancelEventArgs(grid.Rows(row))
-        Cad.Raise(grid, "OnUserDeletingRow", e)
-        If Not e.Cancel Then grid.Rows.RemoveAt(row)
+    ''' <summary>The user selects the rows by their headers and presses Delete.</summary>
+    Private Sub Delete(grid As DataGridView, ParamArray rows As Integer())
+        grid.ClearSelection()
+        For Each row In rows
+            grid.Rows(row).Selected = True
+        Next
+        Key(grid, Keys.Delete)
     End Sub
 
     <Fact>
@@ -119,18 +120,20 @@ Public Class UC_MontajTests
     <Fact>
     Public Sub CatalogueRows_AreDeletedOnlyWhenConfirmed_AndCellsCopiedAndPasted()
         uc.TabControl1.SelectedTab = uc.tabDB
-        Using New Dialogs("No", "Yes")
+        Using dialogs As New Dialogs("No", "Yes", "No")
             Delete(uc.grdBD, 3)
-            Delete(uc.grdBD, 3)
+            Delete(uc.grdBD, 2, 3)
+            Delete(uc.grdBD, 0)
+            Assert.Equal({False, True, False}, dialogs.Texts.Select(Function(t) t.Contains("все выбранные строки")))
         End Using
-        Assert.Equal(3L, Sql("SELECT count(*) FROM elements"))
-        Assert.Null(Sql("SELECT id FROM elements WHERE id = 4"))
+        Assert.Equal("1,2", Sql("SELECT group_concat(id) FROM elements"))
+        Assert.Equal({1L, 2L}, uc.grdBD.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value))
         uc.grdBD.CurrentCell = uc.grdBD.Rows(0).Cells(1)
         Key(uc.grdBD, Keys.Control Or Keys.C)
         Assert.Equal("Задвижка 30ч39р Ду50", Clipboard.GetText())
-        uc.grdBD.CurrentCell = uc.grdBD.Rows(2).Cells(7)
+        uc.grdBD.CurrentCell = uc.grdBD.Rows(1).Cells(7)
         Key(uc.grdBD, Keys.Control Or Keys.V)
-        Assert.Equal("Задвижка 30ч39р Ду50", uc.grdBD.Rows(2).Cells(7).Value)
+        Assert.Equal("Задвижка 30ч39р Ду50", uc.grdBD.Rows(1).Cells(7).Value)
     End Sub
 
     <Fact>
@@ -193,13 +196,15 @@ Public Class UC_MontajTests
         uc.grdStable.CurrentCell.Value = "15"
         Cad.Raise(uc.grdStable, "OnCellEndEdit", New DataGridViewCellEventArgs(1, 0))
         Assert.Equal(15.0, Sql("SELECT X FROM uzel WHERE id = 1"))
-        uc.grdStable.Rows.Add()
-        uc.grdStable.CurrentCell = uc.grdStable.Rows(2).Cells(0)
-        uc.grdStable.CurrentCell.Value = "Гребёнка"
-        Cad.Raise(uc.grdStable, "OnCellEndEdit", New DataGridViewCellEventArgs(0, 2))
+        uc.grdStable.CurrentCell = uc.grdStable.Rows(uc.grdStable.NewRowIndex).Cells(0)
+        uc.grdStable.BeginEdit(False)
+        uc.grdStable.EditingControl.Text = "Гребёнка"
+        uc.grdStable.EndEdit()
         Assert.Equal("Гребёнка", Sql("SELECT name FROM uzel WHERE id = 3 AND ind = 1"))
-        Delete(uc.grdStable, 0)
-        Assert.Equal(2L, Sql("SELECT count(*) FROM uzel"))
+        uc.grdStable.CurrentCell = uc.grdStable.Rows(1).Cells(0)
+        Delete(uc.grdStable, 0, 2)
+        Assert.Equal("2", Sql("SELECT group_concat(id) FROM uzel"))
+        Assert.Equal(1, uc.grdStable.Rows.Count - 1)
         uc.tsSdelete.PerformClick()
         Assert.Equal({0L, 0L}, {Sql("SELECT count(*) FROM uname"), Sql("SELECT count(*) FROM uzel")})
     End Sub
