@@ -509,6 +509,7 @@ Partial Class UC_Montaj
         '
         DataGridViewCellStyle4.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.grdBD.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle4
+        Me.grdBD.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdBD.BackgroundColor = System.Drawing.Color.DimGray
         DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle5.BackColor = System.Drawing.Color.DimGray

@@ -203,6 +203,8 @@ Public Class UC_Montaj
 
         'Перерисовка 
         SetDoubleBuffered(grdBD)
+        ' Mono: AllCells sizing throws while binding, and a handle first made on show rebinds and drops the headers set below, so make it now
+        If onMono Then grdBD.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None : grdBD.Handle.ToString()
 
         'Наполнение таблиц
         Refresh_data()
@@ -911,6 +913,8 @@ Public Class UC_Montaj
         ' The toolbar state follows the tab, because tsSave_Click decides what to save from the
         ' selected tab.
         Dim xTab = TabControl1.SelectedTab.Name
+        ' Mono places grdBD's scroll bars only in a layout while shown; its handle was made while hidden
+        If onMono AndAlso xTab = tabDB.Name Then grdBD.PerformLayout()
         'Переключение кнопок на тулбаре
         If xTab = tabElements.Name Then
             tsPaste.Enabled = False

@@ -96,6 +96,7 @@ Public Class UC_MontajTests
     <Fact>
     Public Sub Catalogue_PasteSaveFilterAndNumericErrors()
         uc.TabControl1.SelectedTab = uc.tabDB
+        Assert.Equal({"Наименование", "False"}, {uc.grdBD.Columns(1).HeaderText, CStr(uc.grdBD.Columns(0).Visible)})
         uc.grdBD.CurrentCell = uc.grdBD.Rows(3).Cells(1)
         Clipboard.SetText("Труба 150" & vbTab & "ГОСТ 2" & vbTab & "12,5" & vbLf & "Отвод 90" & vbTab & "ГОСТ 3" & vbTab & "1,5" & vbTab & "шт" & vbTab & "100" & vbTab & "Отвод")
         uc.tsPaste.PerformClick()
