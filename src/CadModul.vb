@@ -28,51 +28,52 @@ Module CadModul
             tr.Commit()
         End Using
         ' The document is locked before LayoutManager and the writes below change it.
-        doc.LockDocument()
-        Dim lm As LayoutManager = LayoutManager.Current
-        Dim aa = lm.CreateLayout(NewName)
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
-            ' Получаем и открываем копируемый лист
-            Dim newLayout As Layout = CType(tr.GetObject(aa,
-                                                         OpenMode.ForWrite), Layout)
+        Using docLock As DocumentLock = doc.LockDocument()
+            Dim lm As LayoutManager = LayoutManager.Current
+            Dim aa = lm.CreateLayout(NewName)
+            Using tr As Transaction = db.TransactionManager.StartTransaction()
+                ' Получаем и открываем копируемый лист
+                Dim newLayout As Layout = CType(tr.GetObject(aa,
+                                                             OpenMode.ForWrite), Layout)
 
-            Dim idOrigLayout As ObjectId = lm.GetLayoutId(OldName)
-            Dim origLayout As Layout = CType(tr.GetObject(idOrigLayout,
-                                                          OpenMode.ForRead), Layout)
-            newLayout.CopyFrom(origLayout)
-            ' Puts the new tab after the existing ones.
-            newLayout.TabOrder = lm.LayoutCount
+                Dim idOrigLayout As ObjectId = lm.GetLayoutId(OldName)
+                Dim origLayout As Layout = CType(tr.GetObject(idOrigLayout,
+                                                              OpenMode.ForRead), Layout)
+                newLayout.CopyFrom(origLayout)
+                ' Puts the new tab after the existing ones.
+                newLayout.TabOrder = lm.LayoutCount
 
-            Dim btrUst As BlockTableRecord = tr.GetObject(origLayout.BlockTableRecordId,
-                                                          OpenMode.ForRead)
+                Dim btrUst As BlockTableRecord = tr.GetObject(origLayout.BlockTableRecordId,
+                                                              OpenMode.ForRead)
 
-            Dim ids As New ObjectIdCollection()
-            ' Every entity in the source layout's paper space is collected and cloned into the new
-            ' layout's block record.
-            For Each objId As ObjectId In btrUst
-                ids.Add(objId)
-            Next
+                Dim ids As New ObjectIdCollection()
+                ' Every entity in the source layout's paper space is collected and cloned into the new
+                ' layout's block record.
+                For Each objId As ObjectId In btrUst
+                    ids.Add(objId)
+                Next
 
-            Dim map As New IdMapping()
-            db.DeepCloneObjects(ids,
-            newLayout.BlockTableRecordId,
-            map, False)
-            If PrintSub = False Then
-                table.Rows.Add()
-                ' The header shows the 1-based row number; Str adds a leading space, so the third
-                ' row shows " 3".
-                table.Rows(table.RowCount - 1).HeaderCell.Value = Str(table.RowCount)
-                table.Rows(table.RowCount - 1).Cells(1).Value = (NewName)
-                table.Rows(table.RowCount - 1).Cells(2).Value = "Клик"
-            End If
-            If chek = True Then
-                lm.CurrentLayout = NewName
-            End If
-            ' Selects the name cell of the new row.
-            If PrintSub = False Then table.CurrentCell = table.Rows(table.RowCount - 1).Cells(1)
-            tr.Commit()
+                Dim map As New IdMapping()
+                db.DeepCloneObjects(ids,
+                newLayout.BlockTableRecordId,
+                map, False)
+                If PrintSub = False Then
+                    table.Rows.Add()
+                    ' The header shows the 1-based row number; Str adds a leading space, so the third
+                    ' row shows " 3".
+                    table.Rows(table.RowCount - 1).HeaderCell.Value = Str(table.RowCount)
+                    table.Rows(table.RowCount - 1).Cells(1).Value = (NewName)
+                    table.Rows(table.RowCount - 1).Cells(2).Value = "Клик"
+                End If
+                If chek = True Then
+                    lm.CurrentLayout = NewName
+                End If
+                ' Selects the name cell of the new row.
+                If PrintSub = False Then table.CurrentCell = table.Rows(table.RowCount - 1).Cells(1)
+                tr.Commit()
+            End Using
+            doc.Editor.Regen()
         End Using
-        doc.Editor.Regen()
     End Sub
     ''' <summary>
     ''' Copies layout OpenLayer with its paper space entities from drawing file CadOpen into the
@@ -86,102 +87,101 @@ Module CadModul
         Dim dName As String = CadOpen   ' Чертеж из которого вставляется
 
         ' Считываем чертеж во временную базу
-        Dim acDbC As New Database(False, True)
-        ' The file is read into a side database with no document, opened in shared read mode so it
-        ' may stay open elsewhere.
-        acDbC.ReadDwgFile(dName, FileOpenMode.OpenForReadAndAllShare, True, "")
+        Using acDbC As New Database(False, True)
+            ' The file is read into a side database with no document, opened in shared read mode so it
+            ' may stay open elsewhere.
+            acDbC.ReadDwgFile(dName, FileOpenMode.OpenForReadAndAllShare, True, "")
 
-        ' Шаблоны листов специального формата чертежа, который собираемся импортировать
-        Using cpTr As Transaction = acDbC.TransactionManager.StartTransaction()
-            Dim cpLayoutDict As DBDictionary = CType(cpTr.GetObject(acDbC.LayoutDictionaryId, OpenMode.ForRead), DBDictionary)
+            ' Шаблоны листов специального формата чертежа, который собираемся импортировать
+            Using cpTr As Transaction = acDbC.TransactionManager.StartTransaction()
+                Dim cpLayoutDict As DBDictionary = CType(cpTr.GetObject(acDbC.LayoutDictionaryId, OpenMode.ForRead), DBDictionary)
 
-            ' Если лист с указанным именем находится в чертеже...
-            If cpLayoutDict.Contains(Import) Then
-                Dim cpLayout As Layout = cpLayoutDict.GetAt(Import).GetObject(OpenMode.ForRead)
-                Dim cpBlockRecord As BlockTableRecord = cpTr.GetObject(cpLayout.BlockTableRecordId,
-                       OpenMode.ForRead)
-                Dim ids As New ObjectIdCollection()
-                For Each oid As ObjectId In cpBlockRecord
-                    ids.Add(oid)
+                ' Если лист с указанным именем находится в чертеже...
+                If cpLayoutDict.Contains(Import) Then
+                    Dim cpLayout As Layout = cpLayoutDict.GetAt(Import).GetObject(OpenMode.ForRead)
+                    Dim cpBlockRecord As BlockTableRecord = cpTr.GetObject(cpLayout.BlockTableRecordId,
+                           OpenMode.ForRead)
+                    Dim ids As New ObjectIdCollection()
+                    For Each oid As ObjectId In cpBlockRecord
+                        ids.Add(oid)
 
-                Next
-                db = doc.Database
-                ' Начинаем транзакцию
-                Using tr As Transaction = db.TransactionManager.StartTransaction()
+                    Next
+                    db = doc.Database
+                    ' Начинаем транзакцию
                     ' The lock is taken before the block table and layout dictionary are opened
                     ' for write.
-                    doc.LockDocument()
-                    ' Открываем таблицу блоков и записываем его в транзакцию
-                    Dim bt As BlockTable =
-      CType(tr.GetObject(db.BlockTableId,
-                         OpenMode.ForWrite), BlockTable)
-                    ' Создаем запись таблицы для вставки в неё пространства листа
-                    ' и записываем его в транзакцию
-                    Using btr As BlockTableRecord =
-        New BlockTableRecord()
-                        ' The number comes from the source drawing's layout count; three entries
-                        ' in its dictionary give "*Paper_Space2".
-                        btr.Name = "*Paper_Space" & CStr(cpLayoutDict.Count - 1)
-                        bt.Add(btr)
-                        ' The record must be in the database before entities are cloned into it
-                        ' below. DuplicateRecordCloning.Ignore keeps the active drawing's own
-                        ' layers, blocks and styles where names match.
-                        tr.AddNewlyCreatedDBObject(btr, True)
-                        ' Вставляем новую запись блока в словарь блоков
-                        ' Копируем страничные объекты в новое пространство, связанное с новой записью
-                        acDbC.WblockCloneObjects(ids,
-                                                  btr.ObjectId,
-                                                  New IdMapping(),
-                                                  DuplicateRecordCloning.Ignore, False)
+                    Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
+                        ' Открываем таблицу блоков и записываем его в транзакцию
+                        Dim bt As BlockTable =
+          CType(tr.GetObject(db.BlockTableId,
+                             OpenMode.ForWrite), BlockTable)
+                        ' Создаем запись таблицы для вставки в неё пространства листа
+                        ' и записываем его в транзакцию
+                        Using btr As BlockTableRecord =
+            New BlockTableRecord()
+                            ' The number comes from the active drawing's layout count, past its own
+                            ' paper spaces; three entries in its dictionary give "*Paper_Space2".
+                            btr.Name = "*Paper_Space" & CStr(CType(tr.GetObject(db.LayoutDictionaryId, OpenMode.ForRead), DBDictionary).Count - 1)
+                            bt.Add(btr)
+                            ' The record must be in the database before entities are cloned into it
+                            ' below. DuplicateRecordCloning.Ignore keeps the active drawing's own
+                            ' layers, blocks and styles where names match.
+                            tr.AddNewlyCreatedDBObject(btr, True)
+                            ' Вставляем новую запись блока в словарь блоков
+                            ' Копируем страничные объекты в новое пространство, связанное с новой записью
+                            acDbC.WblockCloneObjects(ids,
+                                                      btr.ObjectId,
+                                                      New IdMapping(),
+                                                      DuplicateRecordCloning.Ignore, False)
 
-                        ' Открываем словарь макетов и записываем его в транзакцию
-                        Dim layoutDict As DBDictionary = CType(tr.GetObject(db.LayoutDictionaryId, OpenMode.ForWrite), DBDictionary)
+                            ' Открываем словарь макетов и записываем его в транзакцию
+                            Dim layoutDict As DBDictionary = CType(tr.GetObject(db.LayoutDictionaryId, OpenMode.ForWrite), DBDictionary)
 
-                        Using newLayout As New Layout()
-                            ' Добавляем новый лист в словарь макетов, сохраняем параметры
-                            newLayout.LayoutName = Import
-                            ' The new layout is linked to the new paper space record before its
-                            ' settings are copied from the source layout.
-                            newLayout.AddToLayoutDictionary(db, btr.ObjectId)
-                            tr.AddNewlyCreatedDBObject(newLayout, True)
-                            newLayout.CopyFrom(cpLayout)
-                            ' Копируем параметры настройки, если они заданы и еще не загружены
-                            ' (чтобы не пытаться клонировать стандартные параметры)
-                            Dim layoutDict1 As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
-                            ' An empty name means there is no named page setup to bring over.
-                            If newLayout.PlotSettingsName <> "" Then
-                                ' A page setup of the same name already in the active drawing is
-                                ' kept as is.
-                                If Not layoutDict1.Contains(newLayout.PlotSettingsName) Then
-                                    Dim plotSettingsDict As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForWrite), DBDictionary)
-                                    Using newPS As New PlotSettings(newLayout.ModelType)
-                                        newPS.PlotSettingsName = newLayout.PlotSettingsName
-                                        newPS.AddToPlotSettingsDictionary(db)
-                                        tr.AddNewlyCreatedDBObject(newPS, True)
-                                        ' Копируем параметры настройки из источника
-                                        Dim cpLayoutDict1 As DBDictionary = CType(cpTr.GetObject(acDbC.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
+                            Using newLayout As New Layout()
+                                ' Добавляем новый лист в словарь макетов, сохраняем параметры
+                                newLayout.LayoutName = Import
+                                ' The new layout is linked to the new paper space record before its
+                                ' settings are copied from the source layout.
+                                newLayout.AddToLayoutDictionary(db, btr.ObjectId)
+                                tr.AddNewlyCreatedDBObject(newLayout, True)
+                                newLayout.CopyFrom(cpLayout)
+                                ' Копируем параметры настройки, если они заданы и еще не загружены
+                                ' (чтобы не пытаться клонировать стандартные параметры)
+                                Dim layoutDict1 As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
+                                ' An empty name means there is no named page setup to bring over.
+                                If newLayout.PlotSettingsName <> "" Then
+                                    ' A page setup of the same name already in the active drawing is
+                                    ' kept as is.
+                                    If Not layoutDict1.Contains(newLayout.PlotSettingsName) Then
+                                        Dim plotSettingsDict As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForWrite), DBDictionary)
+                                        Using newPS As New PlotSettings(newLayout.ModelType)
+                                            newPS.PlotSettingsName = newLayout.PlotSettingsName
+                                            newPS.AddToPlotSettingsDictionary(db)
+                                            tr.AddNewlyCreatedDBObject(newPS, True)
+                                            ' Копируем параметры настройки из источника
+                                            Dim cpLayoutDict1 As DBDictionary = CType(cpTr.GetObject(acDbC.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
 
-                                        Dim cpPS As PlotSettings =
-                                           cpLayoutDict1.GetAt(newLayout.PlotSettingsName).GetObject(OpenMode.ForRead)
-                                        newPS.CopyFrom(cpPS)
+                                            Dim cpPS As PlotSettings =
+                                               cpLayoutDict1.GetAt(newLayout.PlotSettingsName).GetObject(OpenMode.ForRead)
+                                            newPS.CopyFrom(cpPS)
 
 
-                                    End Using
+                                        End Using
+                                    End If
                                 End If
-                            End If
+                            End Using
                         End Using
+                        doc.Editor.Regen()
+                        tr.Commit()
                     End Using
-                    doc.Editor.Regen()
-                    tr.Commit()
-                End Using
-            Else
-                doc.Editor.WriteMessage(vbLf & "Лист '" & Import & "' не может быть экспортирован из файла '" & dName & "'.")
-            End If
-            ' The source database is only read, so its transaction is aborted.
-            cpTr.Abort()
-        End Using
+                Else
+                    doc.Editor.WriteMessage(vbLf & "Лист '" & Import & "' не может быть экспортирован из файла '" & dName & "'.")
+                End If
+                ' The source database is only read, so its transaction is aborted.
+                cpTr.Abort()
+            End Using
         ' Закрываем временную базу
-        acDbC.Dispose()
+        End Using
     End Sub
     ''' <summary>
     ''' Returns True when no layout named LayName exists in the active drawing.
@@ -275,10 +275,9 @@ Module CadModul
 
             If ppr.Status <> PromptStatus.OK Then Exit Sub
             Dim insertionPoint As Point3d = ppr.Value
-            doc.LockDocument()
 
             ' Вставляем блок
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim bt As BlockTable = DirectCast(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
 
                 If Not bt.Has(blockName) Then
@@ -334,7 +333,7 @@ Module CadModul
             Dim rotationAngle As Double = promptAngleResult.Value
 
             ' Получаем только что вставленный блок и меняем его угол
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim bt As BlockTable = DirectCast(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
                 Dim btr As BlockTableRecord = DirectCast(tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
 
@@ -482,9 +481,8 @@ Module CadModul
         ' straight above the base gives π/2.
         Dim angle As Double = basePt.GetVectorTo(secondPtRes.Value).AngleOnPlane(plane)
 
-        doc.LockDocument()
         ' Вставляем блок
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
             Dim bt As BlockTable = DirectCast(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
             ' Blocks go into the current space, unlike InsertAndRotateBlock, which always uses
             ' model space.
@@ -641,8 +639,7 @@ Module CadModul
         Dim db As Database = doc.Database
 
         Try
-            doc.LockDocument()
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim entity As Entity = TryCast(tr.GetObject(objId, OpenMode.ForRead), Entity)
 
                 If TypeOf entity Is BlockReference Then
@@ -679,8 +676,7 @@ Module CadModul
         Dim db As Database = doc.Database
 
         Try
-            doc.LockDocument()
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim entity As Entity = TryCast(tr.GetObject(objId, OpenMode.ForRead), Entity)
 
                 If TypeOf entity Is BlockReference Then

@@ -140,8 +140,6 @@ Public Class F_MT
     <ObsoleteAttribute>
     Private Sub btnFindRepl_Click(sender As Object, e As EventArgs) Handles btnFindRepl.Click
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
-        ' Entities can be changed from this window only while the document is locked.
-        doc.LockDocument()
         pbStat.Value = 0
         pbStat.Visible = True
         pbStat.Maximum = mTextIds.Count
@@ -150,7 +148,8 @@ Public Class F_MT
         ' check, so Value never passes it.
         If rbtnMT.Checked = True Then
             For Each Id As ObjectId In mTextIds
-                Using mt As MText = TryCast(Id.Open(OpenMode.ForWrite), MText)
+                ' Entities can be changed from this window only while the document is locked.
+                Using docLock As DocumentLock = doc.LockDocument(), mt As MText = TryCast(Id.Open(OpenMode.ForWrite), MText)
                     If mt <> Nothing Then
                         X = 0
                         Do While X <> cmbReplace.Items.Count
@@ -187,13 +186,12 @@ Public Class F_MT
     <ObsoleteAttribute>
     Private Sub btnSbrosMT_Click(sender As Object, e As EventArgs) Handles btnSbrosMT.Click
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
-        doc.LockDocument()
         pbStat.Value = 0
         pbStat.Visible = True
         If rbtnMT.Checked = True Then
             pbStat.Maximum = mTextIds.Count
             For Each Id As ObjectId In mTextIds
-                Using mt As MText = TryCast(Id.Open(OpenMode.ForWrite), MText)
+                Using docLock As DocumentLock = doc.LockDocument(), mt As MText = TryCast(Id.Open(OpenMode.ForWrite), MText)
                     If mt <> Nothing Then
                         ' Text holds the string without formatting codes. Turning its line feeds
                         ' into \P paragraph breaks and writing it back as Contents drops all
@@ -205,7 +203,7 @@ Public Class F_MT
                 End Using
             Next
         End If
-        If rbtnPoint.Checked = True Then
+        If rbtnML.Checked = True Then
             Dim mlead As AcadMLeader
             For I = 0 To grdData.RowCount - 1
                 mlead = CadDoc.ObjectIdToObject(grdData.Rows(I).Cells(0).Value)
@@ -622,6 +620,8 @@ Public Class F_MT
         lblRes.Visible = True
         If rbtnPoint.Checked = True Then
             For a = 0 To grdData.RowCount - 1
+                ' Rows hidden by the layer filter keep their level.
+                If grdData.Rows(a).Visible = False Then Continue For
                 point = CadDoc.ObjectIdToObject(grdData.Rows(a).Cells(0).Value)
                 ' A point's extents collapse to its position, so only Z changes here.
                 varCoordinates(0) = grdData.Rows(a).Cells(1).Value
@@ -634,6 +634,7 @@ Public Class F_MT
         End If
         If rbtnPL.Checked = True Then
             For b = 0 To grdData.RowCount - 1
+                If grdData.Rows(b).Visible = False Then Continue For
                 pLine = CadDoc.ObjectIdToObject(grdData.Rows(b).Cells(0).Value)
                 ' Elevation is set before Explode so the new segments take the new level. Delete
                 ' then removes the polyline, so its rows point to an erased object until the list
@@ -777,7 +778,12 @@ Public Class F_MT
 
     Private Sub tsAddPoint_Click(sender As Object, e As EventArgs) Handles tsAddPoint.Click
         If grdData.RowCount > 0 Then
-            varInsertionPoint = CadDoc.Utility.GetPoint(, vbCr & "Укажите координаты будущей точки")
+            ' Esc makes the pick throw; the offset then stays as it was.
+            Try
+                varInsertionPoint = CadDoc.Utility.GetPoint(, vbCr & "Укажите координаты будущей точки")
+            Catch ex As System.Runtime.InteropServices.COMException
+                Exit Sub
+            End Try
             If Not IsNothing(varInsertionPoint) Then
                 ' The offset is the picked point minus the current row's X and Y. It is kept only
                 ' as label text, which tsCreatPoint_Click reads back. Row X 100 with a pick at X

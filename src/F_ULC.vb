@@ -79,9 +79,7 @@ Public Class F_ULC
         Dim counter As Integer = 0
         ' Model space is written below, and that needs the document locked. tsSelPoint only reads
         ' and takes no lock.
-        doc.LockDocument()
-
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
             Try
                 Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
                 Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
@@ -172,17 +170,15 @@ Public Class F_ULC
         Dim doc = Core.Application.DocumentManager.MdiActiveDocument
         Dim db = doc.Database
 
-        doc.LockDocument()
-
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
             Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
             Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
             pbStatus.Maximum = grdPoint.Rows.Count
-            ' Each run of three rows becomes one outline, and the loop stops before the new-row
-            ' line. For example, 6 filled rows give Count = 7, so i = 0 and 3 and two outlines are
-            ' drawn.
-            For i = 0 To grdPoint.Rows.Count - 2 Step 3
+            ' Each run of three rows becomes one outline, and the loop stops before a run that
+            ' would reach the new-row line. For example, 6 filled rows give Count = 7, so i = 0 and
+            ' 3 and two outlines are drawn; 4 or 5 filled rows give one.
+            For i = 0 To grdPoint.Rows.Count - 4 Step 3
                 Using pLine As New Polyline3d()
                     pLine.ColorIndex = 15
                     ' The outline is put into model space and registered before any vertex is
@@ -212,7 +208,7 @@ Public Class F_ULC
                         End Using
                     Next
                 End Using
-                ' i is at most Count - 2, so Value stays below Maximum = Count.
+                ' i is at most Count - 4, so Value stays below Maximum = Count.
                 pbStatus.Value = i
                 System.Windows.Forms.Application.DoEvents()
             Next
@@ -231,8 +227,7 @@ Public Class F_ULC
         Dim selRes = ed.GetSelection(filter)
 
         If selRes.Status = PromptStatus.OK Then
-            doc.LockDocument()
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Try
                     Dim selSet As SelectionSet = selRes.Value
                     pbStatus.Maximum = selSet.Count

@@ -18,9 +18,11 @@ Module FormModul
         BitmapToImage = imageSource
     End Function
 
+    ' One generator for every call: a new time-seeded one per call repeats its strings.
+    Private ReadOnly rand As New Random()
+
     Function GenerateString(ByVal minLength As Integer, ByVal maxLength As Integer) As String
         Dim validChars As String = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789"
-        Dim rand As New Random()
         Dim length As Integer = rand.Next(minLength, maxLength)
 
         Dim result As String = String.Empty

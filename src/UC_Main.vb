@@ -192,56 +192,60 @@ Public Class UC_Main
             If grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value = MyLayoutManager.CurrentLayout Then Exit Sub ' Проверка на повторное открытие активного листа, т.к. в коллекции сбиваются индексы листов 
             ' The palette is modeless, so the document must be locked before the layout or
             ' database is changed.
-            acDoc.LockDocument()
-            MyLayoutManager.CurrentLayout = grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value
+            Using docLock As DocumentLock = acDoc.LockDocument()
+                MyLayoutManager.CurrentLayout = grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value
 
-            acCurDb = acDoc.Database ' Устанавливаем соединение с БД
-            'Начинаем обработку
-            Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
-                ' Делаем активным лист c которого хотим брать данные для печати
-                acLayout = acTrans.GetObject(MyLayoutManager.GetLayoutId(MyLayoutManager.CurrentLayout), OpenMode.ForRead)
+                acCurDb = acDoc.Database ' Устанавливаем соединение с БД
+                'Начинаем обработку
+                Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+                    ' Делаем активным лист c которого хотим брать данные для печати
+                    acLayout = acTrans.GetObject(MyLayoutManager.GetLayoutId(MyLayoutManager.CurrentLayout), OpenMode.ForRead)
 
-                ' This media name is kept for cmbPrint_TextChanged, which requests it when
-                ' querying the device's paper list.
-                CadFormat = acLayout.CanonicalMediaName
+                    ' This media name is kept for cmbPrint_TextChanged, which requests it when
+                    ' querying the device's paper list.
+                    CadFormat = acLayout.CanonicalMediaName
 
-                ' Выставляем значения свойств печати из активного листа
-                cmbPrint.Text = acLayout.PlotConfigurationName        ' Принтер
-                cmbFormat.Text = acLayout.CanonicalMediaName          ' Формат
-                cmbStyle.Text = acLayout.CurrentStyleSheet            ' Стиль печати
-                ' Rotation 0 marks the landscape option; every other rotation marks portrait.
-                If acLayout.PlotRotation = PlotRotation.Degrees000 Then rbtnAlb.Checked = True Else rbtnKniga.Checked = True
-                grpPrint.Text = "Свойства печати. Единицы чертежа - " & acLayout.PlotPaperUnits.ToString()
+                    ' Выставляем значения свойств печати из активного листа
+                    cmbPrint.Text = acLayout.PlotConfigurationName        ' Принтер
+                    cmbFormat.Text = acLayout.CanonicalMediaName          ' Формат
+                    cmbStyle.Text = acLayout.CurrentStyleSheet            ' Стиль печати
+                    ' Rotation 0 marks the landscape option; every other rotation marks portrait.
+                    If acLayout.PlotRotation = PlotRotation.Degrees000 Then rbtnAlb.Checked = True Else rbtnKniga.Checked = True
+                    grpPrint.Text = "Свойства печати. Единицы чертежа - " & acLayout.PlotPaperUnits.ToString()
 
-                ' Model has no paper viewports, so the viewport fields are only filled for sheets.
-                If MyLayoutManager.CurrentLayout <> "Model" Then ' При выборе "Model" вставлет пустое значение
-                    Dim vportIds As ObjectIdCollection = acLayout.GetViewports()
-                    ' Проверка на существование видового экрана
-                    If vportIds.Count = 0 Then
-                        acLayout.UpgradeOpen()
-                        acLayout.Initialize()
-                        acLayout.DowngradeOpen()
-                        vportIds = acLayout.GetViewports()
+                    ' Model has no paper viewports, so the viewport fields are only filled for sheets.
+                    If MyLayoutManager.CurrentLayout <> "Model" Then ' При выборе "Model" вставлет пустое значение
+                        Dim vportIds As ObjectIdCollection = acLayout.GetViewports()
+                        ' Проверка на существование видового экрана
+                        If vportIds.Count = 0 Then
+                            acLayout.UpgradeOpen()
+                            acLayout.Initialize()
+                            acLayout.DowngradeOpen()
+                            vportIds = acLayout.GetViewports()
+                        End If
+
+                        txtVport.Text = CStr(vportIds.Count)                  ' Количество видовых экранов
+                        ' GetViewports lists the layout's own paper-space viewport at index 0, so
+                        ' index 1 is the first viewport the user placed on the sheet. The pan, centre,
+                        ' edit and resize handlers use the same index. A sheet left with only its own
+                        ' viewport has none to show.
+                        If vportIds.Count > 1 Then
+                            wVP = acTrans.GetObject(vportIds(1), OpenMode.ForRead) ' Навыбор первого видового экрана
+                            ' Форматы вьюпорта 
+                            CadPaper(0) = wVP.Width
+                            CadPaper(1) = wVP.Height
+                            View_Info()
+                        End If
+                        acDoc.Editor.WriteMessage("Координаты" & vbLf)
+                        Dim vPort As Viewport
+                        For i = 0 To vportIds.Count - 1
+                            vPort = acTrans.GetObject(vportIds(i), OpenMode.ForRead)
+                            acDoc.Editor.WriteMessage("X=" & CStr(vPort.ViewCenter.Coordinate(0)) & " Y=" & vPort.ViewCenter.Coordinate(1) & vbLf)
+                        Next i
                     End If
 
-                    ' GetViewports lists the layout's own paper-space viewport at index 0, so
-                    ' index 1 is the first viewport the user placed on the sheet. The pan, centre,
-                    ' edit and resize handlers use the same index.
-                    wVP = acTrans.GetObject(vportIds(1), OpenMode.ForRead) ' Навыбор первого видового экрана
-                    txtVport.Text = CStr(vportIds.Count)                  ' Количество видовых экранов
-                    ' Форматы вьюпорта 
-                    CadPaper(0) = wVP.Width
-                    CadPaper(1) = wVP.Height
-                    View_Info()
-                    acDoc.Editor.WriteMessage("Координаты" & vbLf)
-                    Dim vPort As Viewport
-                    For i = 0 To vportIds.Count - 1
-                        vPort = acTrans.GetObject(vportIds(i), OpenMode.ForRead)
-                        acDoc.Editor.WriteMessage("X=" & CStr(vPort.ViewCenter.Coordinate(0)) & " Y=" & vPort.ViewCenter.Coordinate(1) & vbLf)
-                    Next i
-                End If
-
-                acTrans.Abort()
+                    acTrans.Abort()
+                End Using
             End Using
         End If
 
@@ -282,7 +286,7 @@ Public Class UC_Main
     End Sub
 
     ''' <summary>
-    ''' Works on acLayout from the last grid click or pan. A layout row must have been opened first.
+    ''' Works on the first user viewport of the current layout, as the pan does.
     ''' </summary>
     Private Sub btnEdit_VP_Click(sender As Object, e As EventArgs) Handles btnEdit_VP.Click
         CadDoc = acApp.ActiveDocument
@@ -297,7 +301,8 @@ Public Class UC_Main
 
         acCurDb = acDoc.Database ' Устанавливаем соединение с БД
         'Начинаем обработку
-        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = acDoc.LockDocument(), acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            acLayout = acTrans.GetObject(LayoutManager.Current.GetLayoutId(LayoutManager.Current.CurrentLayout), OpenMode.ForRead)
             ' Перебираем видовые экраны и ищем удовлетворяющий нас по номеру
             Dim vportIds As ObjectIdCollection = acLayout.GetViewports()
             wVP = acTrans.GetObject(vportIds(1), OpenMode.ForWrite)
@@ -327,7 +332,8 @@ Public Class UC_Main
 
         acCurDb = acDoc.Database ' Устанавливаем соединение с БД
         'Начинаем обработку
-        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = acDoc.LockDocument(), acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            acLayout = acTrans.GetObject(LayoutManager.Current.GetLayoutId(LayoutManager.Current.CurrentLayout), OpenMode.ForRead)
             ' Перебираем видовые экраны и ищем удовлетворяющий нас по номеру
             Dim vportIds As ObjectIdCollection = acLayout.GetViewports()
             wVP = acTrans.GetObject(vportIds(1), OpenMode.ForWrite)
@@ -359,14 +365,12 @@ Public Class UC_Main
             End If
         End If
 
-        acDoc.LockDocument()
-
         Dim MyLayoutManager As LayoutManager = LayoutManager.Current
         ' Сверху изменяем значения центра по оси X
 
         acCurDb = acDoc.Database ' Устанавливаем соединение с БД
         'Начинаем обработку
-        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = acDoc.LockDocument(), acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
 
             ' Делаем активным лист c которого хотим брать данные для печати
             acLayout = acTrans.GetObject(MyLayoutManager.GetLayoutId(MyLayoutManager.CurrentLayout), OpenMode.ForRead)
@@ -497,11 +501,12 @@ Public Class UC_Main
 
                     If grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value <> "Model" Then
                         Dim MyLayoutManager As LayoutManager = LayoutManager.Current
-                        acDoc.LockDocument()
-                        ' The rename uses the name saved in CellBeginEdit, because the cell
-                        ' already holds the new one.
-                        MyLayoutManager.RenameLayout(OldNameLayout, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value)
-                        acDoc.Editor.Regen()
+                        Using docLock As DocumentLock = acDoc.LockDocument()
+                            ' The rename uses the name saved in CellBeginEdit, because the cell
+                            ' already holds the new one.
+                            MyLayoutManager.RenameLayout(OldNameLayout, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value)
+                            acDoc.Editor.Regen()
+                        End Using
                     End If
                 End If
             End If
@@ -667,16 +672,15 @@ Public Class UC_Main
             Coord(2) = PaperWidth
             Coord(3) = PaperHeight
 
-            ' Half the new paper size is added to the left edge. With an edge of 800 and paper 210
-            ' wide, the centre becomes 905.
-            Coord(4) = Coord(0) + Coord(2) / 2                        ' Текущий плюс пол формата печати
-            Coord(5) = Coord(1) + Coord(3) / 2                        ' Текущий плюс пол формата печати
+            ' Half the new paper size, in model units, is added to the left edge. With an edge of
+            ' 800, paper 210 wide and scale 0.5, the centre becomes 1010.
+            Coord(4) = Coord(0) + Coord(2) / 2 / txtS.Text            ' Текущий плюс пол формата печати
+            Coord(5) = Coord(1) + Coord(3) / 2 / txtS.Text            ' Текущий плюс пол формата печати
 
-            acDoc.LockDocument()
             Dim MyLayoutManager As LayoutManager = LayoutManager.Current
             acCurDb = acDoc.Database ' Устанавливаем соединение с БД
             'Начинаем обработку
-            Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = acDoc.LockDocument(), acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
                 ' Делаем активным лист c которого хотим брать данные для печати
                 acLayout = acTrans.GetObject(MyLayoutManager.GetLayoutId(MyLayoutManager.CurrentLayout), OpenMode.ForRead)
 
@@ -699,7 +703,7 @@ Public Class UC_Main
 
                 acTrans.Commit()
             End Using
-            CadDoc.Utility.Prompt("РЕГЕН" & vbCrLf)
+            CadDoc.SendCommand("РЕГЕН" & vbCr)
             acDoc.Editor.WriteMessage(vbLf & "Преобразовано из формата " & CurrentFormat & " в формат " & CadFormat)
 
         End If
@@ -854,8 +858,7 @@ Public Class UC_Main
     ''' </summary>
     Public Sub CreateLayerIfNotExists(layerName As String)
         Dim acDb As Database = Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase
-        acDoc.LockDocument()
-        Using tr As Transaction = acDb.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = acDoc.LockDocument(), tr As Transaction = acDb.TransactionManager.StartTransaction()
             Dim layerTbl As LayerTable = TryCast(tr.GetObject(acDb.LayerTableId, OpenMode.ForWrite), LayerTable)
 
             If Not layerTbl.Has(layerName) Then
@@ -891,8 +894,7 @@ Public Class UC_Main
             Dim textHeight As Double = 5 ' Высота текста
 
             ' Добавляем текст в пространство моделей
-            acDoc.LockDocument()
-            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Using docLock As DocumentLock = acDoc.LockDocument(), tr As Transaction = doc.TransactionManager.StartTransaction()
                 ' Получение блок-таблицы
                 Dim bt As BlockTable = DirectCast(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
 
@@ -1024,9 +1026,8 @@ Public Class UC_Main
         ' Получение ссылки на текущую базу данных чертежа
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        doc.LockDocument()
 
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock As DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
             ' Открываем таблицу блоков
             Dim blkTable As BlockTable = DirectCast(tr.GetObject(db.BlockTableId, OpenMode.ForWrite), BlockTable)
 
@@ -1149,40 +1150,41 @@ Public Class UC_Main
             Try
                 ' The database is created without default objects and without a document, only to
                 ' read the file.
-                Dim dwgDatabase As New Database(False, True)
-                ' NoShare fails if another process has the file open.
-                dwgDatabase.ReadDwgFile(dwgPath, FileOpenMode.OpenForReadAndWriteNoShare, True, "")
+                Using dwgDatabase As New Database(False, True)
+                    ' NoShare fails if another process has the file open.
+                    dwgDatabase.ReadDwgFile(dwgPath, FileOpenMode.OpenForReadAndWriteNoShare, True, "")
 
-                ' Проверка версии файла
-                Dim fileVersion As DwgVersion = dwgDatabase.OriginalFileVersion
-                Select Case fileVersion
-                    Case DwgVersion.AC1012
-                        ShowAlertDialog("Версия чертежа: AutoCAD 2000" & vbCrLf & dwgPath)
-                    Case DwgVersion.AC1013
-                        ShowAlertDialog("Версия чертежа: AutoCAD 2004" & vbCrLf & dwgPath)
-                    Case DwgVersion.AC1014
-                        ShowAlertDialog("Версия чертежа: AutoCAD 2007" & vbCrLf & dwgPath)
-                    Case DwgVersion.AC1015
-                        ShowAlertDialog("Версия чертежа: AutoCAD 2010" & vbCrLf & dwgPath)
-                    Case DwgVersion.AC1021
-                        ShowAlertDialog("Версия чертежа: AutoCAD 2018" & vbCrLf & dwgPath)
-                    Case Else
-                        ShowAlertDialog($"Неизвестная версия: {fileVersion}" & vbCrLf & dwgPath)
-                End Select
+                    ' Проверка версии файла
+                    Dim fileVersion As DwgVersion = dwgDatabase.OriginalFileVersion
+                    Select Case fileVersion
+                        Case DwgVersion.AC1015
+                            ShowAlertDialog("Версия чертежа: AutoCAD 2000" & vbCrLf & dwgPath)
+                        Case DwgVersion.AC1018
+                            ShowAlertDialog("Версия чертежа: AutoCAD 2004" & vbCrLf & dwgPath)
+                        Case DwgVersion.AC1021
+                            ShowAlertDialog("Версия чертежа: AutoCAD 2007" & vbCrLf & dwgPath)
+                        Case DwgVersion.AC1024
+                            ShowAlertDialog("Версия чертежа: AutoCAD 2010" & vbCrLf & dwgPath)
+                        Case DwgVersion.AC1032
+                            ShowAlertDialog("Версия чертежа: AutoCAD 2018" & vbCrLf & dwgPath)
+                        Case Else
+                            ShowAlertDialog($"Неизвестная версия: {fileVersion}" & vbCrLf & dwgPath)
+                    End Select
 
-                ' Проверка, нужно ли пересохранять в версию 2010
-                If MsgBox("Сохранить в 2010?", vbQuestion + vbYesNo) = vbYes Then
+                    ' Проверка, нужно ли пересохранять в версию 2010
+                    If MsgBox("Сохранить в 2010?", vbQuestion + vbYesNo) = vbYes Then
 
-                    ' Пересохраняем файл в версию 2010
-                    Try
-                        ' "plan.dwg" is saved beside the original as "plan-2010.dwg".
-                        Dim newFilePath As String = Replace(dwgPath, ".dwg", "-2010.dwg")
-                        dwgDatabase.SaveAs(newFilePath, DwgVersion.AC1015)
-                        ShowAlertDialog("Чертеж успешно пересохранен в AutoCAD 2010.")
-                    Catch ex As System.Exception
-                        ShowAlertDialog("Ошибка при пересохранении чертежа: " & ex.Message)
-                    End Try
-                End If
+                        ' Пересохраняем файл в версию 2010
+                        Try
+                            ' "plan.dwg" is saved beside the original as "plan-2010.dwg", "PLAN.DWG" as "PLAN-2010.dwg".
+                            Dim newFilePath As String = Replace(dwgPath, ".dwg", "-2010.dwg", , , CompareMethod.Text)
+                            dwgDatabase.SaveAs(newFilePath, DwgVersion.AC1024)
+                            ShowAlertDialog("Чертеж успешно пересохранен в AutoCAD 2010.")
+                        Catch ex As System.Exception
+                            ShowAlertDialog("Ошибка при пересохранении чертежа: " & ex.Message)
+                        End Try
+                    End If
+                End Using
             Catch ex As System.Exception
                 ShowAlertDialog("Ошибка при открытии чертежа: " & ex.Message)
             End Try

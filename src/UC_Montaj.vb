@@ -126,9 +126,9 @@ Public Class UC_Montaj
                             grdSetting.Rows(grdSetting.Rows.Count - 1).Cells(1).Value = parts(1)
                             grdSetting.Rows(grdSetting.Rows.Count - 1).Cells(2).Value = parts(2)
                             grdSetting.Rows(grdSetting.Rows.Count - 1).Cells(3).Value = parts(3)
-                            ' The stored fifth field is not read; any row that matches a saved
-                            ' line is marked visible.
-                            grdSetting.Rows(grdSetting.Rows.Count - 1).Cells(4).Value = True
+                            ' The fifth field holds the visibility as saved: "True", or "False" or
+                            ' empty for an element not marked visible.
+                            grdSetting.Rows(grdSetting.Rows.Count - 1).Cells(4).Value = (parts(4) = "True")
                         End If
                     Next
                 End While
@@ -543,6 +543,8 @@ Public Class UC_Montaj
                             insertCommand.Parameters("@prim").Value = primValue
 
                             insertCommand.ExecuteNonQuery() ' Выполняем запрос INSERT
+                            ' The row now has its record, so the next save updates it.
+                            row.Cells(0).Value = connection.LastInsertRowId
 
                         End If
                     Next
@@ -556,16 +558,16 @@ Public Class UC_Montaj
             Dim connection = New SQLiteConnection($"Data Source={dbPath};Version=3;")
             connection.Open()
 
+            ' The transaction covers the uname insert too, so a rollback of the uzel inserts
+            ' leaves no empty node behind.
+            Dim transaction As SQLiteTransaction = connection.BeginTransaction()
             ' Вставляем новую запись в uname и получаем ind
             Dim insertUnameCommand As New SQLiteCommand("INSERT INTO uname DEFAULT VALUES; SELECT last_insert_rowid();", connection)
-            ' This insert runs before and outside the transaction opened below. The new uname row
-            ' therefore stays even if the uzel inserts are rolled back.
             Dim insertInd As Long = CLng(insertUnameCommand.ExecuteScalar())
 
             ' Готовимся к транзакции для вставки данных в uzel
             Dim commandUzel As New SQLiteCommand()
             commandUzel.Connection = connection
-            Dim transaction As SQLiteTransaction = connection.BeginTransaction()
 
             Try
                 ' Подготавливаем и выполняем запросы INSERT для uzel
@@ -691,11 +693,12 @@ Public Class UC_Montaj
         Dim grid As DataGridView = CType(sender, DataGridView)
 
         ' Обрабатываем сценарий с множественным выбором
-        If grid.SelectedRows.Count > 1 Then
+        ' Once confirmed, the selection's last row, alone by then, is not asked about again.
+        If grid.SelectedRows.Count > 1 OrElse bulkDeleteConfirmed Then
             ' Если флаг ещё не установлен, спросим пользователя, не против ли он удаления всего выделения
             If Not bulkDeleteConfirmed Then
                 ' After Yes, later rows skip this question while bulkDeleteConfirmed stays True.
-                ' grdBD_RowsRemoved sets the flag back to False.
+                ' grdBD_RowsRemoved sets the flag back to False once no selected row is left.
                 Dim bulkResult = MessageBox.Show("Вы уверены, что хотите удалить все выбранные строки? Они будут также удалены из базы данных.",
                                              "Подтверждение удаления", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                 If bulkResult = DialogResult.Yes Then
@@ -749,7 +752,7 @@ Public Class UC_Montaj
 
     Private Sub grdBD_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles grdBD.RowsRemoved
         ' Сбросим флаг после удаления всех строк
-        bulkDeleteConfirmed = False
+        If grdBD.SelectedRows.Count = 0 Then bulkDeleteConfirmed = False
     End Sub
 
     ' Mono removes the selected rows on Delete without raising UserDeletingRow: it is raised here
@@ -778,9 +781,9 @@ Public Class UC_Montaj
     End Sub
 
     Private Sub grdBD_KeyDown(sender As Object, e As KeyEventArgs) Handles grdBD.KeyDown
-        ' Ctrl+C copies only the current cell.
+        ' Ctrl+C copies only the current cell; an empty cell copies nothing.
         If e.Control AndAlso e.KeyCode = Keys.C Then
-            Clipboard.SetText(grdBD.CurrentCell.Value.ToString())
+            If Convert.ToString(grdBD.CurrentCell.Value) <> "" Then Clipboard.SetText(grdBD.CurrentCell.Value.ToString())
             e.Handled = True
         End If
 
@@ -1261,13 +1264,14 @@ Public Class UC_Montaj
             ' colStip holds the element type of the row. DBNull clears the list. An unset cell is
             ' not DBNull, so it queries with an empty type and gets an empty list.
             If IsDBNull(grdStable.Rows(grdStable.CurrentCell.RowIndex).Cells("colStip").Value) = False Then
-                Dim connection = New SQLiteConnection($"Data Source={dbPath};Version=3;")
-                connection.Open()
-                Dim xQuery = "SELECT id, fullName FROM elements WHERE smallName = @smallName"
-                Dim adapter As New SQLiteDataAdapter(xQuery, connection)
-                adapter.SelectCommand.Parameters.AddWithValue("@smallName", Convert.ToString(grdStable.Rows(grdStable.CurrentCell.RowIndex).Cells("colStip").Value))
                 Dim table As New DataTable()
-                adapter.Fill(table)
+                Using connection = New SQLiteConnection($"Data Source={dbPath};Version=3;")
+                    connection.Open()
+                    Dim xQuery = "SELECT id, fullName FROM elements WHERE smallName = @smallName"
+                    Dim adapter As New SQLiteDataAdapter(xQuery, connection)
+                    adapter.SelectCommand.Parameters.AddWithValue("@smallName", Convert.ToString(grdStable.Rows(grdStable.CurrentCell.RowIndex).Cells("colStip").Value))
+                    adapter.Fill(table)
+                End Using
                 cmbSelement.DataSource = table
                 cmbSelement.DisplayMember = "fullName"
                 cmbSelement.ValueMember = "id"

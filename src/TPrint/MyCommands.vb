@@ -81,9 +81,7 @@ Public Class MyCommands
 
         Dim db As Database = doc.Database
 
-        doc.LockDocument()
-
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+        Using docLock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc.LockDocument(), tr As Transaction = doc.TransactionManager.StartTransaction()
             ' Открытие полилинии
             Dim ent As Entity = tr.GetObject(per.ObjectId, OpenMode.ForRead)
 
@@ -91,13 +89,16 @@ Public Class MyCommands
                 Dim poly As Polyline = ent
 
                 ' Анализ сегментов полилинии для нахождения точек пересечения
-                For i As Integer = 0 To poly.NumberOfVertices - 2
-                    Dim line1 As New Line(poly.GetPoint3dAt(i), poly.GetPoint3dAt(i + 1))
+                ' A closed polyline has one more segment, from the last vertex back to the first.
+                Dim lastSegment As Integer = If(poly.Closed, poly.NumberOfVertices - 1, poly.NumberOfVertices - 2)
+                For i As Integer = 0 To lastSegment
+                    Dim line1 As New Line(poly.GetPoint3dAt(i), poly.GetPoint3dAt((i + 1) Mod poly.NumberOfVertices))
 
                     ' Starting at i + 2 skips the next segment. Adjacent segments share a vertex,
-                    ' which would always be reported as an intersection.
-                    For j As Integer = i + 2 To poly.NumberOfVertices - 2
-                        Dim line2 As New Line(poly.GetPoint3dAt(j), poly.GetPoint3dAt(j + 1))
+                    ' which would always be reported as an intersection; so does the closing
+                    ' segment with the first one.
+                    For j As Integer = i + 2 To If(i = 0, poly.NumberOfVertices - 2, lastSegment)
+                        Dim line2 As New Line(poly.GetPoint3dAt(j), poly.GetPoint3dAt((j + 1) Mod poly.NumberOfVertices))
 
                         ' Проверка пересечения двух линий
                         Dim pointCollection As New Point3dCollection()
@@ -150,9 +151,7 @@ Public Class MyCommands
         Dim psr As PromptSelectionResult = ed1.GetSelection(selFilter)
 
         If psr.Status = PromptStatus.OK Then
-            doc1.LockDocument()
-
-            Using tr As Transaction = db1.TransactionManager.StartTransaction()
+            Using docLock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc1.LockDocument(), tr As Transaction = db1.TransactionManager.StartTransaction()
                 Try
 
                     Dim ss As SelectionSet = psr.Value
@@ -290,9 +289,7 @@ Public Class MyCommands
             Exit Sub
         End If
 
-        doc.LockDocument()
-
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
             Dim blRef As BlockReference = TryCast(tr.GetObject(perBlk.ObjectId, OpenMode.ForWrite), BlockReference)
 
             If blRef IsNot Nothing Then
@@ -318,8 +315,9 @@ Public Class MyCommands
                 ' Обновление блока
                 blRef.RecordGraphicsModified(True)
                 ed.WriteMessage("Атрибуты блока обновлены." & vbCrLf)
-                Dim comand As String = "ДИСПАТБЛК"
-                ' Queued to run after this command ends, not immediately.
+                Dim comand As String = "ДИСПАТБЛК "
+                ' Queued to run after this command ends, not immediately; the trailing space
+                ' submits it.
                 Application.DocumentManager.MdiActiveDocument.SendStringToExecute(comand, True, False, False)
 
             Else
@@ -374,6 +372,8 @@ Public Class MyCommands
         Dim dx As Double = lineEnd.X - lineStart.X
         Dim dy As Double = lineEnd.Y - lineStart.Y
         Dim mag As Double = Math.Sqrt(dx * dx + dy * dy)
+        ' A closed outline starts and ends at one point: the distance is then to that point.
+        If mag = 0 Then Return Math.Sqrt((point.X - lineStart.X) ^ 2 + (point.Y - lineStart.Y) ^ 2)
         dx /= mag
         dy /= mag
 

@@ -69,9 +69,12 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Friend ReadOnly Path As String
         Friend ReadOnly Ed As New Editor()
         Friend Com As Interop.AcadDocument
+        ''' <summary>Locks taken and not yet disposed; the database is written only while there is one.</summary>
+        Friend Locks As Integer
 
         Friend Sub New(db As Database, path As String)
             Me.Db = db : Me.Path = path
+            db.Document = Me
             Com = New Interop.AcadDocument(Me)
         End Sub
 
@@ -101,7 +104,8 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         End Property
 
         Public Function LockDocument() As DocumentLock
-            Return New DocumentLock()
+            Locks += 1
+            Return New DocumentLock(Me)
         End Function
 
         ''' <summary>Queues a command line for the host to run after the current command.</summary>
@@ -112,7 +116,15 @@ Namespace Autodesk.AutoCAD.ApplicationServices
 
     Public NotInheritable Class DocumentLock
         Inherits Runtime.DisposableWrapper
-        Friend Sub New()
+        Private doc As Document
+
+        Friend Sub New(doc As Document)
+            Me.doc = doc
+        End Sub
+
+        Public Overrides Sub Dispose()
+            If doc IsNot Nothing Then doc.Locks -= 1
+            doc = Nothing
         End Sub
     End Class
 

@@ -21,11 +21,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Enum
 
     Public Enum DwgVersion
-        AC1012
-        AC1013
-        AC1014
         AC1015
+        AC1018
         AC1021
+        AC1024
         AC1032
     End Enum
 
@@ -60,7 +59,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         ''' <summary>Opens the object without a transaction; changes stay when it is disposed.</summary>
         Public Function Open(mode As OpenMode) As DBObject
-            Return Resolve()
+            Dim obj = Resolve()
+            If mode = OpenMode.ForWrite Then Db.CheckLock()
+            Return obj
         End Function
 
         ''' <summary>Opens the object in the top transaction of its own database.</summary>
@@ -133,6 +134,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend ReadOnly Variables As New Dictionary(Of String, Object)
         Friend Version As DwgVersion = DwgVersion.AC1032
         Friend CurrentLayout As String = "Model"
+        Friend Document As ApplicationServices.Document
         Private nextHandle As Long = 1100
 
         Public Sub New(buildDefaultDrawing As Boolean, noDocument As Boolean)
@@ -178,6 +180,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Function Layout(name As String) As Layout
             Return Layouts.GetAt(name).Resolve()
         End Function
+
+        ''' <summary>A drawing open in a document is written only while the document is locked (a command locks it for its run).</summary>
+        Friend Sub CheckLock()
+            If Document IsNot Nothing AndAlso Document.Locks = 0 Then Throw New Runtime.Exception("eLockViolation")
+        End Sub
 
         ''' <summary>Gives obj a number (its own, or the next free one) and hands it to its owner.</summary>
         Friend Function Add(obj As DBObject, owner As DBObject, Optional handle As Long = 0) As ObjectId
@@ -297,7 +304,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
         Public Function GetObject(id As ObjectId, mode As OpenMode) As DBObject
             Dim obj = id.Resolve()
-            If mode = OpenMode.ForWrite Then Record(obj)
+            If mode = OpenMode.ForWrite Then db.CheckLock() : Record(obj)
             Return obj
         End Function
 
@@ -360,6 +367,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
 
         Public Sub UpgradeOpen()
+            If Db IsNot Nothing Then Db.CheckLock()
             If Db IsNot Nothing AndAlso Db.Transactions.Count > 0 Then Db.Transactions.Last().Record(Me)
         End Sub
 
@@ -469,6 +477,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
 
         Public Function Add(record As SymbolTableRecord) As ObjectId
+            If Has(record.Name) Then Throw New Runtime.Exception("eDuplicateRecordName")
             Return Db.Add(record, Me)
         End Function
 

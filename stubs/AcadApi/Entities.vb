@@ -131,6 +131,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
+        Public ReadOnly Property Closed As Boolean
+            Get
+                Return _Closed
+            End Get
+        End Property
+
         Public Function GetPoint2dAt(index As Integer) As Point2d
             Return _Vertex(index)
         End Function

@@ -79,7 +79,9 @@ Namespace AcadStandIn
             Try
                 Run(line)
                 Do While CommandLine.Queued.Count > 0
-                    Run(CommandLine.Queued.Dequeue())
+                    ' Queued text is typed at the command line: only a space, CR or LF at its end submits it.
+                    Dim queued = CommandLine.Queued.Dequeue()
+                    If queued.EndsWith(" ") OrElse queued.EndsWith(vbCr) OrElse queued.EndsWith(vbLf) Then Run(queued) Else CommandLine.Write(vbLf & "Command: " & queued)
                 Loop
             Finally
                 busy = False
@@ -113,8 +115,12 @@ Namespace AcadStandIn
                         Return
                     End If
                     Dim method = commands(name)
-                    If (method.GetCustomAttribute(Of CommandMethodAttribute)().Flags And CommandFlags.UsePickSet) = 0 Then doc.Ed.PickFirst = Nothing
-                    Invoke(method)
+                    Dim flags = method.GetCustomAttribute(Of CommandMethodAttribute)().Flags
+                    If (flags And CommandFlags.UsePickSet) = 0 Then doc.Ed.PickFirst = Nothing
+                    ' A command locks its drawing while it runs; a session command does not.
+                    Using If((flags And CommandFlags.Session) = 0, doc.LockDocument(), Nothing)
+                        Invoke(method)
+                    End Using
                     doc.Ed.PickFirst = Nothing
             End Select
         End Sub

@@ -71,6 +71,11 @@ Friend Module Cad
         control.GetType().GetMethods(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).First(Function(m) m.Name = onEvent AndAlso m.GetParameters().Length = 1).Invoke(control, {e})
     End Sub
 
+    ''' <summary>Locks of the active drawing taken and not released: every handler releases its own.</summary>
+    Friend Function Locks() As Integer
+        Return Core.Application.DocumentManager.MdiActiveDocument.Locks
+    End Function
+
     Friend Sub CloseWindows()
         For Each window In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             window.Dispose()

@@ -9,7 +9,7 @@ Public Class CadModulTests
     Private ReadOnly grid As New DataGridView()
 
     Private Function Layout(name As String) As Layout
-        Return doc.Database.Layout(name)
+        Return Core.Application.DocumentManager.MdiActiveDocument.Database.Layout(name)
     End Function
 
     Private Function PaperSpace(name As String) As List(Of Entity)
@@ -56,6 +56,8 @@ Public Class CadModulTests
         Assert.Equal({"DWG To PDF.pc3", "ISO_full_bleed_A4_(297.00_x_210.00_MM)", "PDF A4"}, {sheet.PlotConfigurationName, sheet.CanonicalMediaName, sheet.PlotSettingsName})
         Assert.Equal({"Viewport", "Viewport", "DBText"}, PaperSpace("Лист1").Select(Function(e) e.GetType().Name))
         Assert.True(Core.Application.DocumentManager.MdiActiveDocument.Database.PageSetups.Contains("PDF A4"))
+        CadModul.ImportLayer(file, "Лист2")
+        Assert.Equal({"*Paper_Space", "*Paper_Space1", "*Paper_Space2"}, {"Layout1", "Лист1", "Лист2"}.Select(Function(n) CType(Layout(n).BlockTableRecordId.Resolve(), BlockTableRecord).Name))
         Dim message = Cad.Output(Sub() CadModul.ImportLayer(file, "Нет такого"))
         Assert.Contains("Лист 'Нет такого' не может быть экспортирован", message)
         IO.File.Delete(file)
@@ -139,5 +141,6 @@ Public Class CadModulTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         grid.Dispose()
+        Assert.Equal(0, Cad.Locks())
     End Sub
 End Class

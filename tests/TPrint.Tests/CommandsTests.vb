@@ -58,6 +58,13 @@ Public Class CommandsTests
         Assert.Equal({3.0, 5.0}, circles.Select(Function(c) c._Radius))
         Assert.Contains("Выберите корректную полилинию.", Cad.Run("FindIntersections", "1230", "esc"))
         Assert.Equal(4, Cad.ModelSpace(Of Circle)().Count)
+        Dim bowtie = Cad.Item(Of Polyline)(1200)
+        bowtie._Vertex = New List(Of Point2d) From {New Point2d(0, 0), New Point2d(0, 100), New Point2d(100, 0), New Point2d(100, 100)}
+        bowtie._Closed = True
+        Using New Dialogs("2")
+            Cad.Run("FindIntersections", "1200")
+        End Using
+        Assert.Equal({New Point3d(50, 50, 0)}, Cad.ModelSpace(Of Circle)().Skip(4).Select(Function(c) c.Center))
     End Sub
 
     <Fact>
@@ -80,6 +87,11 @@ Public Class CommandsTests
         End Using
         Assert.Equal({New Point2d(0, 200), New Point2d(80, 200)}, pline._Vertex)
         Assert.Equal(5, pline._Elevation)
+        pline._Vertex = New List(Of Point2d) From {New Point2d(0, 0), New Point2d(50, 1), New Point2d(100, 0), New Point2d(100, 100), New Point2d(0, 100), New Point2d(0, 0)}
+        Using New Dialogs("25")
+            Cad.Run("ThinPolyline", "1201")
+        End Using
+        Assert.Equal({New Point2d(0, 0), New Point2d(100, 0), New Point2d(100, 100), New Point2d(0, 100), New Point2d(0, 0)}, pline._Vertex)
     End Sub
 
     <Fact>

@@ -54,6 +54,9 @@ Public Class F_MTTests
         Assert.Equal("Без форматирования", Contents(1242))
         form.btnSbrosMT.PerformClick()
         Assert.Equal({"Насосная\PСтанция", "12.5"}, {Contents(1240), Contents(1241)})
+        List(form.rbtnML)
+        form.btnSbrosMT.PerformClick()
+        Assert.Equal({"ML", "3"}, {Cad.Item(Of MLeader)(1250)._Contents, CStr(Cad.Item(Of MLeader)(1250)._ColorIndex)})
     End Sub
 
     <Fact>
@@ -61,6 +64,13 @@ Public Class F_MTTests
         form.txtLevel.Text = "7a"
         Assert.Equal("7", form.txtLevel.Text)
         List(form.rbtnPoint)
+        form.chkLayer.Checked = True
+        form.cmbLayer.SelectedItem = "Трубы"
+        Using New Dialogs()
+            form.txtPolyPoint.PerformClick()
+        End Using
+        Assert.Equal({10.0, 12.0}, Cad.ModelSpace(Of DBPoint)().Select(Function(p) p._Position.Z))
+        form.chkLayer.Checked = False
         Using dialogs As New Dialogs()
             form.txtPolyPoint.PerformClick()
             Assert.Equal({"Выполненно"}, dialogs.Texts)
@@ -115,6 +125,9 @@ Public Class F_MTTests
         Cad.Answer("403,5")
         form.tsAddPoint.PerformClick()
         Assert.Equal({"3", "5"}, {form.lblX.Text, form.lblY.Text})
+        Cad.Answer("esc")
+        form.tsAddPoint.PerformClick()
+        Assert.Equal({"3", "5"}, {form.lblX.Text, form.lblY.Text})
         Using New Dialogs()
             form.tsCreatPoint.PerformClick()
             List(form.rbtnCircle)
@@ -144,5 +157,6 @@ Public Class F_MTTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Cad.CloseWindows()
+        Assert.Equal(0, Cad.Locks())
     End Sub
 End Class

@@ -46,6 +46,7 @@ Public Class F_ULCTests
         Assert.Equal(6, Rows().Count)
         Assert.Equal({200.0, 0, 0}, Rows()(2))
         Assert.Equal({200.0, 50, 0}, Rows()(5))
+        form.grdPoint.Rows.Add(7, 7, 7)
         form.tsPline.PerformClick()
         Dim triangles = Cad.ModelSpace(Of Polyline3d)()
         Assert.Equal(2, triangles.Count)
@@ -67,5 +68,6 @@ Public Class F_ULCTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Cad.CloseWindows()
+        Assert.Equal(0, Cad.Locks())
     End Sub
 End Class

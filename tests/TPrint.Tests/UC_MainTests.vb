@@ -67,10 +67,17 @@ Public Class UC_MainTests
         uc.tsRefresh.PerformClick()
         ClickSheet("Пустой")
         Assert.Equal("2", uc.txtVport.Text)
+        SheetViewport("Лист2").IsErased = True
+        ClickSheet("Лист2")
+        Assert.Equal("1", uc.txtVport.Text)
     End Sub
 
     <Fact>
     Public Sub ViewportEdits_CentreAndArrows_PanByThePaperSize_AndCloneFirst()
+        LayoutManager.Current.CurrentLayout = "Лист2"
+        uc.txtX.Text = "110" : uc.txtY.Text = "40" : uc.txtS.Text = "1"
+        uc.btnEdit_VP.PerformClick()
+        Assert.Equal(New Point2d(110, 40), SheetViewport("Лист2").ViewCenter)
         ClickSheet("Лист1")
         uc.txtX.Text = "600.6" : uc.txtY.Text = "30" : uc.txtS.Text = "2"
         uc.btnEdit_VP.PerformClick()
@@ -154,9 +161,10 @@ Public Class UC_MainTests
         Dim viewport = SheetViewport("Лист1")
         Assert.Equal({466.5, 73.5, 210, 297}, {viewport.ViewCenter.X, viewport.ViewCenter.Y, viewport.Width, viewport.Height})
         uc.cmbFormat.Text = "ISO_full_bleed_A3_(297.00_x_420.00_MM)"
+        uc.txtS.Text = "2"
         uc.btnFormat.PerformClick()
         Assert.Equal("ISO_full_bleed_A3_(297.00_x_420.00_MM)", doc.Database.Layout("Лист1").CanonicalMediaName)
-        Assert.Equal(420, SheetViewport("Лист1").Height)
+        Assert.Equal({505, 77.5, 420, 2}, {SheetViewport("Лист1").ViewCenter.X, SheetViewport("Лист1").ViewCenter.Y, SheetViewport("Лист1").Height, SheetViewport("Лист1").CustomScale})
     End Sub
 
     <Fact>
@@ -203,13 +211,15 @@ Public Class UC_MainTests
 
     <Fact>
     Public Sub OpeningADrawingFile_ShowsItsVersion_AndSavesA2010Copy()
-        Dim path = TempDrawing()
+        Dim path = IO.Path.ChangeExtension(TempDrawing(), ".DWG")
+        IO.File.Move(IO.Path.ChangeExtension(path, ".dwg"), path)
         Using dialogs As New Dialogs(path, "OK", "Yes", "OK")
             uc.ToolStripButton1.PerformClick()
-            Assert.Equal({"Версия чертежа: AutoCAD 2018" & vbCrLf & path, "Сохранить в 2010?", "Чертеж успешно пересохранен в AutoCAD 2010."}, dialogs.Texts.Skip(1))
+            Assert.Equal({"Версия чертежа: AutoCAD 2007" & vbCrLf & path, "Сохранить в 2010?", "Чертеж успешно пересохранен в AutoCAD 2010."}, dialogs.Texts.Skip(1))
         End Using
-        Dim copy = path.Replace(".dwg", "-2010.dwg")
-        Assert.Contains("Version = AC1015", IO.File.ReadAllText(copy))
+        Dim copy = path.Replace(".DWG", "-2010.dwg")
+        Assert.Contains("Version = AC1024", IO.File.ReadAllText(copy))
+        Assert.Contains("Version = AC1021", IO.File.ReadAllText(path))
         IO.File.Delete(path) : IO.File.Delete(copy)
     End Sub
 
@@ -233,5 +243,6 @@ Public Class UC_MainTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Cad.CloseWindows()
+        Assert.Equal(0, Cad.Locks())
     End Sub
 End Class

@@ -114,6 +114,10 @@ Public Class UC_MontajTests
         Assert.Equal("Задвижка Ду50 изм.", Sql("SELECT fullName FROM elements WHERE id = 1"))
         Assert.Equal("Труба 150|12.5|100.0|Труба", Sql("SELECT fullName || '|' || massa || '|' || diam || '|' || smallName FROM elements WHERE id = 4"))
         Assert.Equal("Отвод 90|1.5|100.0|Отвод", Sql("SELECT fullName || '|' || massa || '|' || diam || '|' || smallName FROM elements WHERE id = 5"))
+        Using New Dialogs()
+            uc.tsSave.PerformClick()
+        End Using
+        Assert.Equal(5L, Sql("SELECT count(*) FROM elements"))
         uc.cmbDB.SelectedItem = "Труба"
         Assert.Equal({"Труба 150"}, uc.grdBD.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value))
     End Sub
@@ -133,6 +137,7 @@ Public Class UC_MontajTests
         Key(uc.grdBD, Keys.Control Or Keys.C)
         Assert.Equal("Задвижка 30ч39р Ду50", Clipboard.GetText())
         uc.grdBD.CurrentCell = uc.grdBD.Rows(1).Cells(7)
+        Key(uc.grdBD, Keys.Control Or Keys.C)
         Key(uc.grdBD, Keys.Control Or Keys.V)
         Assert.Equal("Задвижка 30ч39р Ду50", uc.grdBD.Rows(1).Cells(7).Value)
     End Sub
@@ -144,7 +149,8 @@ Public Class UC_MontajTests
         uc.tsSave.PerformClick()
         Assert.Equal("Задвижка;Задвижка 30ч39р;2;Трубы;True" & vbCrLf & "Труба;;3;;", IO.File.ReadAllText(settings))
         uc.tsUpdate.PerformClick()
-        Assert.Equal({"3", "True"}, uc.grdSetting.Rows(1).Cells.Cast(Of DataGridViewCell)().Skip(2).Where(Function(c, i) i <> 1).Select(Function(c) CStr(c.Value)))
+        Assert.Equal({"3", "False"}, uc.grdSetting.Rows(1).Cells.Cast(Of DataGridViewCell)().Skip(2).Where(Function(c, i) i <> 1).Select(Function(c) CStr(c.Value)))
+        Assert.Equal(True, uc.grdSetting.Rows(0).Cells(4).Value)
         uc.grdSetting.CurrentCell = uc.grdSetting.Rows(0).Cells(4)
         uc.grdSetting.CurrentCell.Value = False
         Cad.Raise(uc.grdSetting, "OnCellEndEdit", New DataGridViewCellEventArgs(4, 0))
@@ -246,5 +252,6 @@ Public Class UC_MontajTests
         SQLiteConnection.ClearAllPools()
         IO.File.Delete(catalogue)
         IO.File.Delete(settings)
+        Assert.Equal(0, Cad.Locks())
     End Sub
 End Class
