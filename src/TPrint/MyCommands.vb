@@ -117,7 +117,7 @@ Public Class MyCommands
                                 Else
                                     newCircle = New Circle(pt, Vector3d.ZAxis, 5) ' Радиус круга по умолчанию
                                 End If
-                                Dim btrId As ObjectId = btr.AppendEntity(newCircle)
+                                btr.AppendEntity(newCircle)
                                 tr.AddNewlyCreatedDBObject(newCircle, True)
                             Next
                         End If
@@ -142,16 +142,16 @@ Public Class MyCommands
 
     <CommandMethod("GetRegV")>
     Public Sub GetUniqueLineCoordinates()
-        Dim doc1 As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
-        Dim db1 As Database = doc1.Database
-        Dim ed1 As Editor = doc1.Editor
+        Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
+        Dim db As Database = doc.Database
+        Dim ed As Editor = doc.Editor
 
         ' Выбор всех REGION объектов
         Dim selFilter As New SelectionFilter(New TypedValue() {New TypedValue(CInt(DxfCode.Start), "REGION")})
-        Dim psr As PromptSelectionResult = ed1.GetSelection(selFilter)
+        Dim psr As PromptSelectionResult = ed.GetSelection(selFilter)
 
         If psr.Status = PromptStatus.OK Then
-            Using docLock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc1.LockDocument(), tr As Transaction = db1.TransactionManager.StartTransaction()
+            Using docLock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc.LockDocument(), tr As Transaction = db.TransactionManager.StartTransaction()
                 Try
 
                     Dim ss As SelectionSet = psr.Value
@@ -171,7 +171,7 @@ Public Class MyCommands
                             reg.GetStretchPoints(corners)
 
                             ' Создаем 3D полилинию для каждого региона
-                            Dim bt As BlockTable = tr.GetObject(db1.BlockTableId, OpenMode.ForRead)
+                            Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
                             Dim btr As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
                             Using pline3d As New Polyline3d()
@@ -201,7 +201,7 @@ Public Class MyCommands
                         End If
 
                         ' Добавляем вывод сообщения
-                        ed1.WriteMessage(vbLf & "Создано 3d полилиний -  " & (counter + 1) & " цвет 30 смотрит вверх, а цвет 170 смотрит вниз")
+                        ed.WriteMessage(vbLf & "Создано 3d полилиний -  " & (counter + 1) & " цвет 30 смотрит вверх, а цвет 170 смотрит вниз")
 
                         ' Увеличиваем счетчик
                         counter += 1
@@ -213,14 +213,14 @@ Public Class MyCommands
 
                     tr.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                    ed1.WriteMessage("Ошибка: {0}", ex.Message)
+                    ed.WriteMessage("Ошибка: {0}", ex.Message)
                     ' The transaction is committed even after an error, so polylines created
                     ' before the failure stay in the drawing.
                     tr.Commit()
                 End Try
             End Using
         Else
-            ed1.WriteMessage("Отменено или произошла ошибка при выборе объектов.")
+            ed.WriteMessage("Отменено или произошла ошибка при выборе объектов.")
         End If
     End Sub
 
@@ -315,10 +315,9 @@ Public Class MyCommands
                 ' Обновление блока
                 blRef.RecordGraphicsModified(True)
                 ed.WriteMessage("Атрибуты блока обновлены." & vbCrLf)
-                Dim comand As String = "ДИСПАТБЛК "
                 ' Queued to run after this command ends, not immediately; the trailing space
                 ' submits it.
-                Application.DocumentManager.MdiActiveDocument.SendStringToExecute(comand, True, False, False)
+                Application.DocumentManager.MdiActiveDocument.SendStringToExecute("ДИСПАТБЛК ", True, False, False)
 
             Else
                 ed.WriteMessage("Выбранный объект не является блоком.")
@@ -496,7 +495,7 @@ Public Class MyCommands
     ''' </summary>
     <LispFunction("MyLispFunction", "MyLispFunctionLocal")>
     Public Function MyLispFunction(ByVal args As ResultBuffer) As Object
-        Return (1)
+        Return 1
     End Function
 
 End Class
