@@ -15,7 +15,6 @@ Module CadModul
     Sub Copylayout(ByVal OldName As String, ByVal NewName As String, ByVal table As DataGridView, ByVal chek As Boolean, ByVal PrintSub As Boolean)
         Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        db = doc.Database
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             Dim layouts As DBDictionary = CType(tr.GetObject(db.LayoutDictionaryId, OpenMode.ForRead), DBDictionary)
             ' Checked before CreateLayout, so an existing name only writes a message and leaves
@@ -30,10 +29,10 @@ Module CadModul
         ' The document is locked before LayoutManager and the writes below change it.
         Using docLock As DocumentLock = doc.LockDocument()
             Dim lm As LayoutManager = LayoutManager.Current
-            Dim aa = lm.CreateLayout(NewName)
+            Dim newLayoutId = lm.CreateLayout(NewName)
             Using tr As Transaction = db.TransactionManager.StartTransaction()
                 ' Получаем и открываем копируемый лист
-                Dim newLayout As Layout = CType(tr.GetObject(aa,
+                Dim newLayout As Layout = CType(tr.GetObject(newLayoutId,
                                                              OpenMode.ForWrite), Layout)
 
                 Dim idOrigLayout As ObjectId = lm.GetLayoutId(OldName)
@@ -43,13 +42,13 @@ Module CadModul
                 ' Puts the new tab after the existing ones.
                 newLayout.TabOrder = lm.LayoutCount
 
-                Dim btrUst As BlockTableRecord = tr.GetObject(origLayout.BlockTableRecordId,
+                Dim origBlockRecord As BlockTableRecord = tr.GetObject(origLayout.BlockTableRecordId,
                                                               OpenMode.ForRead)
 
                 Dim ids As New ObjectIdCollection()
                 ' Every entity in the source layout's paper space is collected and cloned into the new
                 ' layout's block record.
-                For Each objId As ObjectId In btrUst
+                For Each objId As ObjectId In origBlockRecord
                     ids.Add(objId)
                 Next
 
@@ -62,7 +61,7 @@ Module CadModul
                     ' The header shows the 1-based row number; Str adds a leading space, so the third
                     ' row shows " 3".
                     table.Rows(table.RowCount - 1).HeaderCell.Value = Str(table.RowCount)
-                    table.Rows(table.RowCount - 1).Cells(1).Value = (NewName)
+                    table.Rows(table.RowCount - 1).Cells(1).Value = NewName
                     table.Rows(table.RowCount - 1).Cells(2).Value = "Клик"
                 End If
                 If chek = True Then
@@ -76,29 +75,27 @@ Module CadModul
         End Using
     End Sub
     ''' <summary>
-    ''' Copies layout OpenLayer with its paper space entities from drawing file CadOpen into the
-    ''' active drawing. If the file has no such layout, a message is written and nothing changes.
+    ''' Copies layout layoutName with its paper space entities from drawing file drawingPath into
+    ''' the active drawing. If the file has no such layout, a message is written and nothing changes.
     ''' </summary>
-    Sub ImportLayer(ByVal CadOpen As String, ByVal OpenLayer As String)
-        ' Импортирует указанный лист из чертежа CadOpen
+    Sub ImportLayout(ByVal drawingPath As String, ByVal layoutName As String)
+        ' Импортирует указанный лист из чертежа drawingPath
         Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        Dim Import As String = OpenLayer ' Вставляемый Лист
-        Dim dName As String = CadOpen   ' Чертеж из которого вставляется
 
         ' Считываем чертеж во временную базу
         Using acDbC As New Database(False, True)
             ' The file is read into a side database with no document, opened in shared read mode so it
             ' may stay open elsewhere.
-            acDbC.ReadDwgFile(dName, FileOpenMode.OpenForReadAndAllShare, True, "")
+            acDbC.ReadDwgFile(drawingPath, FileOpenMode.OpenForReadAndAllShare, True, "")
 
             ' Шаблоны листов специального формата чертежа, который собираемся импортировать
             Using cpTr As Transaction = acDbC.TransactionManager.StartTransaction()
                 Dim cpLayoutDict As DBDictionary = CType(cpTr.GetObject(acDbC.LayoutDictionaryId, OpenMode.ForRead), DBDictionary)
 
                 ' Если лист с указанным именем находится в чертеже...
-                If cpLayoutDict.Contains(Import) Then
-                    Dim cpLayout As Layout = cpLayoutDict.GetAt(Import).GetObject(OpenMode.ForRead)
+                If cpLayoutDict.Contains(layoutName) Then
+                    Dim cpLayout As Layout = cpLayoutDict.GetAt(layoutName).GetObject(OpenMode.ForRead)
                     Dim cpBlockRecord As BlockTableRecord = cpTr.GetObject(cpLayout.BlockTableRecordId,
                            OpenMode.ForRead)
                     Dim ids As New ObjectIdCollection()
@@ -106,7 +103,6 @@ Module CadModul
                         ids.Add(oid)
 
                     Next
-                    db = doc.Database
                     ' Начинаем транзакцию
                     ' The lock is taken before the block table and layout dictionary are opened
                     ' for write.
@@ -139,7 +135,7 @@ Module CadModul
 
                             Using newLayout As New Layout()
                                 ' Добавляем новый лист в словарь макетов, сохраняем параметры
-                                newLayout.LayoutName = Import
+                                newLayout.LayoutName = layoutName
                                 ' The new layout is linked to the new paper space record before its
                                 ' settings are copied from the source layout.
                                 newLayout.AddToLayoutDictionary(db, btr.ObjectId)
@@ -147,22 +143,22 @@ Module CadModul
                                 newLayout.CopyFrom(cpLayout)
                                 ' Копируем параметры настройки, если они заданы и еще не загружены
                                 ' (чтобы не пытаться клонировать стандартные параметры)
-                                Dim layoutDict1 As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
+                                Dim plotSettingsDict As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
                                 ' An empty name means there is no named page setup to bring over.
                                 If newLayout.PlotSettingsName <> "" Then
                                     ' A page setup of the same name already in the active drawing is
                                     ' kept as is.
-                                    If Not layoutDict1.Contains(newLayout.PlotSettingsName) Then
-                                        Dim plotSettingsDict As DBDictionary = CType(tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForWrite), DBDictionary)
+                                    If Not plotSettingsDict.Contains(newLayout.PlotSettingsName) Then
+                                        tr.GetObject(db.PlotSettingsDictionaryId, OpenMode.ForWrite)
                                         Using newPS As New PlotSettings(newLayout.ModelType)
                                             newPS.PlotSettingsName = newLayout.PlotSettingsName
                                             newPS.AddToPlotSettingsDictionary(db)
                                             tr.AddNewlyCreatedDBObject(newPS, True)
                                             ' Копируем параметры настройки из источника
-                                            Dim cpLayoutDict1 As DBDictionary = CType(cpTr.GetObject(acDbC.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
+                                            Dim cpPlotSettingsDict As DBDictionary = CType(cpTr.GetObject(acDbC.PlotSettingsDictionaryId, OpenMode.ForRead), DBDictionary)
 
                                             Dim cpPS As PlotSettings =
-                                               cpLayoutDict1.GetAt(newLayout.PlotSettingsName).GetObject(OpenMode.ForRead)
+                                               cpPlotSettingsDict.GetAt(newLayout.PlotSettingsName).GetObject(OpenMode.ForRead)
                                             newPS.CopyFrom(cpPS)
 
 
@@ -175,7 +171,7 @@ Module CadModul
                         tr.Commit()
                     End Using
                 Else
-                    doc.Editor.WriteMessage(vbLf & "Лист '" & Import & "' не может быть экспортирован из файла '" & dName & "'.")
+                    doc.Editor.WriteMessage(vbLf & "Лист '" & layoutName & "' не может быть экспортирован из файла '" & drawingPath & "'.")
                 End If
                 ' The source database is only read, so its transaction is aborted.
                 cpTr.Abort()
@@ -187,19 +183,18 @@ Module CadModul
     ''' Returns True when no layout named LayName exists in the active drawing.
     ''' </summary>
     Function UnicLayout(ByVal LayName As String) As Boolean
-        Dim aa As Boolean = True
+        Dim unique As Boolean = True
         Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        db = doc.Database
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             Dim layouts As DBDictionary = CType(tr.GetObject(db.LayoutDictionaryId, OpenMode.ForRead), DBDictionary)
             If layouts.Contains(LayName) Then
-                aa = False
+                unique = False
             End If
             ' The transaction only reads, so aborting changes nothing.
             tr.Abort()
         End Using
-        UnicLayout = aa
+        UnicLayout = unique
     End Function
 
     ''' <summary>
@@ -241,9 +236,9 @@ Module CadModul
             Using tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim blockTable As BlockTable = DirectCast(tr.GetObject(db.BlockTableId, OpenMode.ForRead), BlockTable)
                 For Each blockId As ObjectId In blockTable
-                    Dim blockRef As BlockTableRecord = DirectCast(tr.GetObject(blockId, OpenMode.ForRead), BlockTableRecord)
-                    If blockRef.IsDynamicBlock Then
-                        dynamicBlocks.Add(blockRef.Name)
+                    Dim blockDef As BlockTableRecord = DirectCast(tr.GetObject(blockId, OpenMode.ForRead), BlockTableRecord)
+                    If blockDef.IsDynamicBlock Then
+                        dynamicBlocks.Add(blockDef.Name)
                     End If
                 Next
                 tr.Commit()
@@ -255,17 +250,11 @@ Module CadModul
         Return dynamicBlocks
     End Function
 
-    ''' <summary>
-    ''' Set to the block name on each pass of InsertAndRotateBlock.
-    ''' </summary>
-    Dim bn As String
-
 
     Sub InsertAndRotateBlock(ByVal blockName As String, ByVal scale As Double, ByVal layer As String, ByVal data As List(Of String))
         ' Insertion repeats until a point or angle prompt is cancelled; a missing block ends the
         ' loop with nothing inserted.
         Do
-            bn = blockName
             Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
             Dim db As Database = doc.Database
             Dim ed As Editor = doc.Editor
@@ -286,15 +275,14 @@ Module CadModul
                     Exit Do
                 End If
 
-                ' Despite its name this is the model space record, so blocks from here always go
-                ' to model space.
-                Dim blockDef As BlockTableRecord = DirectCast(tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
+                ' Blocks from here always go to model space.
+                Dim modelSpace As BlockTableRecord = DirectCast(tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
 
                 Dim br As New BlockReference(insertionPoint, bt(blockName))
                 br.SetDatabaseDefaults()
                 ' The reference is appended and added to the transaction before its dynamic
                 ' properties are read below.
-                blockDef.AppendEntity(br)
+                modelSpace.AppendEntity(br)
                 br.ScaleFactors = New Scale3d(scale, scale, scale) ' Масштабируем блок
                 br.Layer = layer
                 tr.AddNewlyCreatedDBObject(br, True)
@@ -441,7 +429,7 @@ Module CadModul
                         ' offset, 4 X scale, 5 rotation, 6 "Угол1", 7 layer, 8-16 properties.
                         ' Angles are stored in degrees, so a rotation of 1.5708 becomes about 90.
                         ' Ugol is a string and is converted to a number by the multiplication.
-                        table.Rows.Add(blockName, vc.X, vc.Y, vc.Z, blockReference.ScaleFactors.X, blockReference.Rotation * 180 / Math.PI, (Ugol) * 180 / Math.PI, layer, name, obozn, massa, edizm, diametr, vr_type, vidimost, Dlina, Mirror)
+                        table.Rows.Add(blockName, vc.X, vc.Y, vc.Z, blockReference.ScaleFactors.X, blockReference.Rotation * 180 / Math.PI, Ugol * 180 / Math.PI, layer, name, obozn, massa, edizm, diametr, vr_type, vidimost, Dlina, Mirror)
                     End If
                 Next
                 tr.Commit()
@@ -534,13 +522,13 @@ Module CadModul
                     Dim props As DynamicBlockReferencePropertyCollection = br.DynamicBlockReferencePropertyCollection
                     For Each prop As DynamicBlockReferenceProperty In props
                         ed.WriteMessage($"Параметр: {prop.PropertyName}, Значение: {prop.Value}" & vbCrLf)
-                        If prop.PropertyName = "Наименование" Then prop.Value = (row.Cells(8).Value)
-                        If prop.PropertyName = "Обозначение" Then prop.Value = (row.Cells(9).Value)
-                        If prop.PropertyName = "Масса" Then prop.Value = (row.Cells(10).Value)
-                        If prop.PropertyName = "Единица_измерения" Then prop.Value = (row.Cells(11).Value)
-                        If prop.PropertyName = "Диаметр" Then prop.Value = (row.Cells(12).Value.ToString())
-                        If prop.PropertyName = "Тип" Then prop.Value = (row.Cells(13).Value)
-                        If prop.PropertyName = "Видимость" Then prop.Value = (row.Cells(14).Value)
+                        If prop.PropertyName = "Наименование" Then prop.Value = row.Cells(8).Value
+                        If prop.PropertyName = "Обозначение" Then prop.Value = row.Cells(9).Value
+                        If prop.PropertyName = "Масса" Then prop.Value = row.Cells(10).Value
+                        If prop.PropertyName = "Единица_измерения" Then prop.Value = row.Cells(11).Value
+                        If prop.PropertyName = "Диаметр" Then prop.Value = row.Cells(12).Value.ToString()
+                        If prop.PropertyName = "Тип" Then prop.Value = row.Cells(13).Value
+                        If prop.PropertyName = "Видимость" Then prop.Value = row.Cells(14).Value
                         If prop.PropertyName = "Длина" Then
                             Dim DlValue As String = row.Cells(15).Value?.ToString()
                             Dim dlina As Double
@@ -558,8 +546,8 @@ Module CadModul
                             If MtValue IsNot Nothing AndAlso IsNumeric(MtValue) Then
                                 ' Any nonzero number gives 1 and zero gives 0, so "2" becomes 1;
                                 ' the value is assigned as Short.
-                                Dim mtrArray As Short = If(Convert.ToInt32(MtValue) = 0, 0S, 1S)
-                                prop.Value = mtrArray ' Присваиваем короткое число свойству "Зеркало"
+                                Dim mirror As Short = If(Convert.ToInt32(MtValue) = 0, 0S, 1S)
+                                prop.Value = mirror ' Присваиваем короткое число свойству "Зеркало"
                             Else
                                 MsgBox("Недопустимое значение для параметра 'Зеркало'")
                             End If
@@ -685,7 +673,6 @@ Module CadModul
                     For Each prop As DynamicBlockReferenceProperty In properties
                         If prop.PropertyName = _name Then
                             prop.Value = _val
-                        Else
                         End If
                     Next
                 End If

@@ -552,7 +552,7 @@ Public Class UC_Main
         Load_View()
     End Sub
 
-    Private Sub tsImportLayer_Click(sender As Object, e As EventArgs) Handles tsImportLayout.Click
+    Private Sub tsImportLayout_Click(sender As Object, e As EventArgs) Handles tsImportLayout.Click
         CadDoc = acApp.ActiveDocument
         If CadDocName <> CadDoc.Name Then
             If MsgBox("Активный документ изменён, хотите обновить палитру?", vbQuestion + vbYesNo, "LEdit") = vbYes Then
@@ -569,7 +569,7 @@ Public Class UC_Main
             ' Получаем выбранный путь к файлу
             Dim selectedFilePath As String = openFileDialog1.FileName
             ' Cancelling the InputBox passes an empty sheet name.
-            ImportLayer(selectedFilePath, InputBox("Напишите наименование листа", "Импорт настроек листа"))
+            ImportLayout(selectedFilePath, InputBox("Напишите наименование листа", "Импорт настроек листа"))
             Load_View()
         End If
     End Sub

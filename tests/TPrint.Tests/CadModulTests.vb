@@ -47,18 +47,18 @@ Public Class CadModulTests
     End Sub
 
     <Fact>
-    Public Sub ImportLayer_BringsTheSheetItsEntitiesAndPageSetup_FromADrawingFile()
+    Public Sub ImportLayout_BringsTheSheetItsEntitiesAndPageSetup_FromADrawingFile()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "import-" & Guid.NewGuid().ToString("N") & ".dwg")
         doc.Database.SaveAs(file, DwgVersion.AC1015)
         Cad.Open("")
-        CadModul.ImportLayer(file, "Лист1")
+        CadModul.ImportLayout(file, "Лист1")
         Dim sheet = Layout("Лист1")
         Assert.Equal({"DWG To PDF.pc3", "ISO_full_bleed_A4_(297.00_x_210.00_MM)", "PDF A4"}, {sheet.PlotConfigurationName, sheet.CanonicalMediaName, sheet.PlotSettingsName})
         Assert.Equal({"Viewport", "Viewport", "DBText"}, PaperSpace("Лист1").Select(Function(e) e.GetType().Name))
         Assert.True(Core.Application.DocumentManager.MdiActiveDocument.Database.PageSetups.Contains("PDF A4"))
-        CadModul.ImportLayer(file, "Лист2")
+        CadModul.ImportLayout(file, "Лист2")
         Assert.Equal({"*Paper_Space", "*Paper_Space1", "*Paper_Space2"}, {"Layout1", "Лист1", "Лист2"}.Select(Function(n) CType(Layout(n).BlockTableRecordId.Resolve(), BlockTableRecord).Name))
-        Dim message = Cad.Output(Sub() CadModul.ImportLayer(file, "Нет такого"))
+        Dim message = Cad.Output(Sub() CadModul.ImportLayout(file, "Нет такого"))
         Assert.Contains("Лист 'Нет такого' не может быть экспортирован", message)
         IO.File.Delete(file)
     End Sub
