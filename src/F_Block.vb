@@ -219,11 +219,7 @@ Public Class F_Block
                         For j = LBound(acadDynProperties) To UBound(acadDynProperties)
                             Dim acadProperty As AcadDynamicBlockReferenceProperty
                             acadProperty = acadDynProperties(j)
-                            If IsArray(acadProperty.Value) Then
-                                Dim ind As Long
-                                For ind = LBound(acadProperty.Value) To UBound(acadProperty.Value)
-                                Next
-                            Else
+                            If Not IsArray(acadProperty.Value) Then
                                 grdBlock.Rows(grdBlock.RowCount - 1).Cells(Y).Value = acadProperty.Value
                                 ' The header comes from the latest row, so the columns line up
                                 ' only if every reference lists its properties in the same order.
