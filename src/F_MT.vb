@@ -16,7 +16,7 @@ Public Class F_MT
     Private X As Integer
     Private RepVal As Boolean
     Private FBold As Boolean = False
-    Private FItalyc As Boolean = False
+    Private FItalic As Boolean = False
     Private cadObj As Autodesk.AutoCAD.Interop.Common.AcadEntity
     Private varInsertionPoint(1) As Double
     Private StopSub As Boolean = False
@@ -34,8 +34,7 @@ Public Class F_MT
     ''' DoubleBuffered is protected on Control, so it is set through reflection to cut grid flicker.
     ''' </summary>
     Public Shared Sub SetDoubleBuffered(control As Control)
-        Dim aType As Type = GetType(Control)
-        Dim p = aType.InvokeMember("DoubleBuffered",
+        GetType(Control).InvokeMember("DoubleBuffered",
                 System.Reflection.BindingFlags.Instance Or
                 System.Reflection.BindingFlags.NonPublic Or
                 System.Reflection.BindingFlags.SetProperty, Nothing, control, New Object() {True})
@@ -43,8 +42,8 @@ Public Class F_MT
     Private Sub F_MT_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SetDoubleBuffered(grdData)
         ' Installed system fonts fill cmbFont, the target of font replacement.
-        Dim ffOtObjekta As New System.Drawing.Text.InstalledFontCollection()
-        For Each aFontFamily As System.Drawing.FontFamily In ffOtObjekta.Families
+        Dim installedFonts As New System.Drawing.Text.InstalledFontCollection()
+        For Each aFontFamily As System.Drawing.FontFamily In installedFonts.Families
             cmbFont.Items.Add(aFontFamily.Name)
         Next
         acApp = Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication
@@ -165,7 +164,7 @@ Public Class F_MT
                                 Else
                                     mt.Contents = Replace(mt.Contents, "|b1", "|b0")
                                 End If
-                                If FItalyc = True Then
+                                If FItalic = True Then
                                     mt.Contents = Replace(mt.Contents, "|i0", "|i1")
                                 Else
                                     mt.Contents = Replace(mt.Contents, "|i1", "|i0")
@@ -436,24 +435,24 @@ Public Class F_MT
             grdData.Columns(6).Visible = True
 
             For Each Id As ObjectId In textIds
-                Using pl As DBText = TryCast(Id.Open(OpenMode.ForRead), DBText)
+                Using txt As DBText = TryCast(Id.Open(OpenMode.ForRead), DBText)
 
                     grdData.Rows.Add()
                     grdData.Rows(grdData.RowCount - 1).HeaderCell.Value = Str(grdData.RowCount)
-                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = pl.ObjectId.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = txt.ObjectId.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, ")", "")
-                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = pl.GeometricExtents.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = txt.GeometricExtents.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ")", "")
                     Dim mS() As String = Split(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ",")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = mS(0)
                     grdData.Rows(grdData.RowCount - 1).Cells(2).Value = mS(1)
                     grdData.Rows(grdData.RowCount - 1).Cells(3).Value = mS(2)
-                    grdData.Rows(grdData.RowCount - 1).Cells(4).Value = pl.TextString
-                    grdData.Rows(grdData.RowCount - 1).Cells(6).Value = pl.TextStyleName
-                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = pl.Layer.ToString
-                    grdData.Rows(grdData.RowCount - 1).Cells(8).Value = pl.Height
+                    grdData.Rows(grdData.RowCount - 1).Cells(4).Value = txt.TextString
+                    grdData.Rows(grdData.RowCount - 1).Cells(6).Value = txt.TextStyleName
+                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = txt.Layer.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(8).Value = txt.Height
 
                     pbStat.Value += 1
                     System.Windows.Forms.Application.DoEvents()
@@ -487,21 +486,21 @@ Public Class F_MT
                 If StopSub = True Then
                     Exit For
                 End If
-                Using pl As DBPoint = TryCast(Id.Open(OpenMode.ForRead), DBPoint)
+                Using pt As DBPoint = TryCast(Id.Open(OpenMode.ForRead), DBPoint)
 
                     grdData.Rows.Add()
                     grdData.Rows(grdData.RowCount - 1).HeaderCell.Value = Str(grdData.RowCount)
-                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = pl.ObjectId.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = pt.ObjectId.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, ")", "")
-                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = pl.GeometricExtents.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = pt.GeometricExtents.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ")", "")
                     Dim mS() As String = Split(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ",")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = mS(0)
                     grdData.Rows(grdData.RowCount - 1).Cells(2).Value = mS(1)
                     grdData.Rows(grdData.RowCount - 1).Cells(3).Value = mS(2)
-                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = pl.Layer.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = pt.Layer.ToString
                     ' Points have no size of their own; 1 gives tsView_Click a one-unit zoom
                     ' window.
                     grdData.Rows(grdData.RowCount - 1).Cells(8).Value = 1
@@ -539,22 +538,22 @@ Public Class F_MT
                 If StopSub = True Then
                     Exit For
                 End If
-                Using pl As Circle = TryCast(Id.Open(OpenMode.ForRead), Circle)
+                Using circ As Circle = TryCast(Id.Open(OpenMode.ForRead), Circle)
 
                     grdData.Rows.Add()
                     grdData.Rows(grdData.RowCount - 1).HeaderCell.Value = Str(grdData.RowCount)
-                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = pl.ObjectId.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(0).Value = circ.ObjectId.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(0).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(0).Value, ")", "")
                     ' The centre text is (x,y,z), so the split yields exactly three values.
-                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = pl.Center.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(1).Value = circ.Center.ToString
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, "(", "")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = Replace(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ")", "")
                     Dim mS() As String = Split(grdData.Rows(grdData.RowCount - 1).Cells(1).Value, ",")
                     grdData.Rows(grdData.RowCount - 1).Cells(1).Value = mS(0)
                     grdData.Rows(grdData.RowCount - 1).Cells(2).Value = mS(1)
                     grdData.Rows(grdData.RowCount - 1).Cells(3).Value = mS(2)
-                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = pl.Layer.ToString
+                    grdData.Rows(grdData.RowCount - 1).Cells(7).Value = circ.Layer.ToString
                     ' Circles also get size 1, not their radius, for the zoom window.
                     grdData.Rows(grdData.RowCount - 1).Cells(8).Value = 1
                     pbStat.Value += 1
@@ -587,11 +586,11 @@ Public Class F_MT
         End If
     End Sub
     Private Sub btnI_Click(sender As Object, e As EventArgs) Handles btnI.Click
-        If FItalyc = False Then
-            FItalyc = True
+        If FItalic = False Then
+            FItalic = True
             btnI.BackColor = Color.LightBlue
         Else
-            FItalyc = False
+            FItalic = False
             btnI.BackColor = Color.White
         End If
     End Sub
@@ -872,8 +871,8 @@ Public Class F_MT
             If StopSub = True Then
                 Exit For
             End If
-            Using pl As DBPoint = TryCast(Id.Open(OpenMode.ForRead), DBPoint)
-                tChar = pl.GeometricExtents.ToString
+            Using pt As DBPoint = TryCast(Id.Open(OpenMode.ForRead), DBPoint)
+                tChar = pt.GeometricExtents.ToString
                 tChar = Replace(tChar, "(", "")
                 tChar = Replace(tChar, ")", "")
                 Dim mS() As String = Split(tChar, ",")
@@ -907,7 +906,7 @@ Public Class F_MT
         tsCancel.Visible = False
     End Sub
 
-    Private Sub bntCancel_Click(sender As Object, e As EventArgs) Handles tsCancel.Click
+    Private Sub tsCancel_Click(sender As Object, e As EventArgs) Handles tsCancel.Click
         StopSub = True
     End Sub
 End Class
