@@ -117,7 +117,7 @@ Public Class F_ULC
         SetDoubleBuffered(grdPoint)
     End Sub
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles tsRegion.Click
+    Private Sub tsRegion_Click(sender As Object, e As EventArgs) Handles tsRegion.Click
         Dim doc = Core.Application.DocumentManager.MdiActiveDocument
         Dim db = doc.Database
         Dim ed = doc.Editor
@@ -198,13 +198,13 @@ Public Class F_ULC
                                grdPoint.Rows(i + 2).Cells(1).Value,
                                grdPoint.Rows(i + 2).Cells(2).Value))
                     For Each pt As Point3d In pointsList
-                        Using pcTR As New PolylineVertex3d(pt)
-                            pLine.AppendVertex(pcTR)
+                        Using vertex As New PolylineVertex3d(pt)
+                            pLine.AppendVertex(vertex)
                             ' Closing joins the last vertex back to the first, so three rows make
                             ' a triangle. Setting it on every pass gives the same result as
                             ' setting it once.
                             pLine.Closed = True
-                            tr.AddNewlyCreatedDBObject(pcTR, True)
+                            tr.AddNewlyCreatedDBObject(vertex, True)
                         End Using
                     Next
                 End Using
@@ -250,10 +250,10 @@ Public Class F_ULC
                                 tr.AddNewlyCreatedDBObject(pLine, True)
 
                                 For Each pt As Point3d In ptk
-                                    Using pcTR As New PolylineVertex3d(pt)
-                                        pLine.AppendVertex(pcTR)
+                                    Using vertex As New PolylineVertex3d(pt)
+                                        pLine.AppendVertex(vertex)
                                         pLine.Closed = True
-                                        tr.AddNewlyCreatedDBObject(pcTR, True)
+                                        tr.AddNewlyCreatedDBObject(vertex, True)
                                     End Using
                                 Next
                             End Using
