@@ -28,7 +28,7 @@ Public Class UC_Main
     Dim autoNum As Integer
     Dim FBlockName As String = "Форматы"
 
-    Private Sub UserControl1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub UC_Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Load_View()
         ' Подписка на событие активации документа
         AddHandler Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.DocumentActivated, AddressOf DocumentManager_DocumentActivated
@@ -36,7 +36,7 @@ Public Class UC_Main
     Private Sub Load_View()
         ' Получаем ссылку на текущее приложение AutoCAD
         acDoc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
-        acApp = CType(Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication, AcadApplication)
+        acApp = Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication
         ' ActiveDocument throws when no drawing is open. The palette is then disabled and the
         ' grids keep their old contents.
         Try
@@ -107,9 +107,7 @@ Public Class UC_Main
         grdVport.Rows.Clear() ' Очищаем таблицу
         ' Every block record is scanned, but viewports occur only in layout blocks. Other blocks
         ' add nothing.
-        Dim tr As Transaction = acDoc.TransactionManager.StartTransaction()
-
-        Using tr
+        Using tr As Transaction = acDoc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = DirectCast(tr.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
 
             For Each btrId As ObjectId In bt
@@ -257,14 +255,13 @@ Public Class UC_Main
         txtY.Text = wVP.ViewCenter.Coordinate(1)
         txtS.Text = wVP.CustomScale
         ' Radians are converted to degrees, so 1.5708 shows as 90.
-        txtAngle.Text = wVP.TwistAngle * 180 / 3.141592653589793
+        txtAngle.Text = wVP.TwistAngle * 180 / Math.PI
     End Sub
 
     Private Sub cmbPrint_TextChanged(sender As Object, e As EventArgs) Handles cmbPrint.TextChanged, cmbPrint.SelectedIndexChanged
         ' Any error is skipped, such as a device that rejects the stored media. The format list
         ' then holds only what was added before the failure.
         On Error Resume Next
-        Dim i As Integer
         ' Свержу форматы бумаги в зависимости от принтера
         If cmbPrint.Text <> "" Then
             cmbFormat.Items.Clear() ' Очищаем список форматов
@@ -274,11 +271,8 @@ Public Class UC_Main
                 With PlotSettingsValidator.Current
                     ' Зададим имя печатающего/записывающего устройства
                     .SetPlotConfigurationName(newPlotSettings, cmbPrint.Text, CadFormat)
-                    i = 0
-                    For Each strNameP As String In PlotSettingsValidator.Current.GetCanonicalMediaNameList(newPlotSettings)
+                    For Each strNameP As String In .GetCanonicalMediaNameList(newPlotSettings)
                         cmbFormat.Items.Add(strNameP)
-
-                        i = i + 1
                     Next
                 End With
             End Using
@@ -353,7 +347,7 @@ Public Class UC_Main
     ''' Pans the first user viewport of the current layout, taken from LayoutManager, not from the
     ''' selected grid row. A positive X moves right and a positive Y moves up.
     ''' </summary>
-    Private Sub Viev_Edit(sdvigX As Integer, sdvigY As Integer)
+    Private Sub View_Edit(sdvigX As Integer, sdvigY As Integer)
 
         CadDoc = acApp.ActiveDocument
         If CadDocName <> CadDoc.Name Then
@@ -405,56 +399,56 @@ Public Class UC_Main
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(CadPaper(0), 0)
+        View_Edit(CadPaper(0), 0)
     End Sub
 
     Private Sub btnLeft_Click(sender As Object, e As EventArgs) Handles btnLeft.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(-CadPaper(0), 0)
+        View_Edit(-CadPaper(0), 0)
     End Sub
 
     Private Sub btnUp_Click(sender As Object, e As EventArgs) Handles btnUp.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(0, CadPaper(1))
+        View_Edit(0, CadPaper(1))
     End Sub
 
     Private Sub btnDown_Click(sender As Object, e As EventArgs) Handles btnDown.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(0, -CadPaper(1))
+        View_Edit(0, -CadPaper(1))
     End Sub
 
     Private Sub btnLU_Click(sender As Object, e As EventArgs) Handles btnLU.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(-CadPaper(0), CadPaper(1))
+        View_Edit(-CadPaper(0), CadPaper(1))
     End Sub
 
     Private Sub btnRU_Click(sender As Object, e As EventArgs) Handles btnRU.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(CadPaper(0), CadPaper(1))
+        View_Edit(CadPaper(0), CadPaper(1))
     End Sub
 
     Private Sub btnRD_Click(sender As Object, e As EventArgs) Handles btnRD.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(CadPaper(0), -CadPaper(1))
+        View_Edit(CadPaper(0), -CadPaper(1))
     End Sub
 
     Private Sub btnLD_Click(sender As Object, e As EventArgs) Handles btnLD.Click
         If chkKlon.Checked Then
             CopyLayout(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value, grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & "-" & grdLayout.RowCount, grdLayout, chkKlon.Checked, False)
         End If
-        Viev_Edit(-CadPaper(0), -CadPaper(1))
+        View_Edit(-CadPaper(0), -CadPaper(1))
     End Sub
 
     Private Sub КопироватьToolStripButton_Click(sender As Object, e As EventArgs) Handles КопироватьToolStripButton.Click
@@ -487,10 +481,9 @@ Public Class UC_Main
                     ' Получаем имена листов
                     Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction
                         Dim AcLayoutDict As DBDictionary = acTrans.GetObject(acCurDb.LayoutDictionaryId, OpenMode.ForRead)
-                        ' A true result means the name is already taken. The cell reverts and no
-                        ' rename is made.
-                        Dim IsGood As Boolean = AcLayoutDict.Contains(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value)
-                        If IsGood Then
+                        ' A name already taken reverts the cell, and no rename is made.
+                        Dim nameTaken As Boolean = AcLayoutDict.Contains(grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value)
+                        If nameTaken Then
                             acDoc.Editor.WriteMessage(vbLf & "Лист " & grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value & " уже есть в чертеже. " & OldNameLayout)
                             grdLayout.Rows(grdLayout.CurrentCell.RowIndex).Cells(1).Value = OldNameLayout
                             acTrans.Commit()
@@ -791,9 +784,7 @@ Public Class UC_Main
     Private Sub ПометитьВМоделиToolStripMenuItem_Click(sender As Object, e As EventArgs)
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Dim ed As Autodesk.AutoCAD.EditorInput.Editor = doc.Editor
-        Dim tr As Transaction = doc.TransactionManager.StartTransaction()
-
-        Using tr
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = DirectCast(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
 
             For Each btrId As ObjectId In bt
@@ -882,8 +873,8 @@ Public Class UC_Main
     Private Sub МеткаЛистаToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles МеткаЛистаToolStripMenuItem.Click
         ' Получение ссылки на текущий документ
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
-        Dim blockName As String = "Lorvilio_имя листа"
-        CreateLayerIfNotExists(blockName)
+        Dim layerName As String = "Lorvilio_имя листа"
+        CreateLayerIfNotExists(layerName)
         ' Перебираем таблицу вьюпортов
         For row As Integer = 0 To grdVport.Rows.Count - 1
 
@@ -906,8 +897,7 @@ Public Class UC_Main
                 acText.Position = textPosition
                 acText.Height = textHeight
                 acText.TextString = CStr(grdVport(colName.Index, row).Value) ' Текст из ячейки DataGridView
-                ' This must be the same layer name created at the top of the procedure.
-                acText.Layer = "Lorvilio_имя листа"
+                acText.Layer = layerName
 
                 ' Добавление текста в пространство моделей
                 btr.AppendEntity(acText)
@@ -929,32 +919,29 @@ Public Class UC_Main
     Private Sub PasteBlock()
         ' Получение ссылки на активный AutoCAD Application
         If TabControl1.SelectedIndex = 2 Then
-            Dim acApp As AcadApplication = CType(Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication, AcadApplication)
+            Dim acApp As AcadApplication = Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication
 
             ' Получение ссылки на текущий документ
-            Dim acDoc As AcadDocument = acApp.ActiveDocument
-
-            ' Имя блока, который нужно найти
-            Dim targetBlockName As String = "Форматы"
+            Dim activeDoc As AcadDocument = acApp.ActiveDocument
 
             ' Создание счетчика для подсчета количества найденных блоков
             Dim blockCount As Integer = 0
 
             ' Перебор блоков в текущем документе
-            For Each blkRef As AcadObject In acDoc.ModelSpace
+            For Each blkRef As AcadObject In activeDoc.ModelSpace
                 If blkRef.ObjectName = "AcDbBlockReference" Then
                     ' Only references with attributes are counted, so a frame without attributes
                     ' does not raise the number.
                     If CObj(blkRef).HasAttributes Then
                         Dim acBlockRef As AcadBlockReference = DirectCast(blkRef, AcadBlockReference)
                         ' Проверка имени блока
-                        If acBlockRef.EffectiveName = targetBlockName Then
+                        If acBlockRef.EffectiveName = FBlockName Then
                             blockCount += 1
                         End If
                     End If
                 End If
             Next
-            lblCount.Text = "Количество блоков " & targetBlockName & ": " & blockCount
+            lblCount.Text = "Количество блоков " & FBlockName & ": " & blockCount
             txtNum.Text = blockCount + 1
         End If
 
