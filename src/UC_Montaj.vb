@@ -106,16 +106,16 @@ Public Class UC_Montaj
                 End If
 
                 'Что бы заполнить список типов блоков, заполняем его из базы SQLite
-                Dim queryLayers As String = "SELECT DISTINCT smallName FROM elements WHERE smallName IS NOT NULL ORDER BY smallName"
-                Dim commandLayers As New SQLiteCommand(queryLayers, connection)
-                Dim readerLayers As SQLiteDataReader = commandLayers.ExecuteReader()
+                Dim queryTypes As String = "SELECT DISTINCT smallName FROM elements WHERE smallName IS NOT NULL ORDER BY smallName"
+                Dim commandTypes As New SQLiteCommand(queryTypes, connection)
+                Dim readerTypes As SQLiteDataReader = commandTypes.ExecuteReader()
 
                 cmbDB.Items.Clear()
                 grdSetting.Rows.Clear()
-                While readerLayers.Read()
-                    cmbDB.Items.Add(readerLayers("smallName").ToString())
+                While readerTypes.Read()
+                    cmbDB.Items.Add(readerTypes("smallName").ToString())
                     'Добавляем в грид настроек строку для каждого уникального типа элементов
-                    grdSetting.Rows.Add(readerLayers("smallName").ToString(), "", 1, "")
+                    grdSetting.Rows.Add(readerTypes("smallName").ToString(), "", 1, "")
                     'Проверка загрузки и запись переменных по элементам
                     For Each item As String In loadedList
                         Dim parts As String() = item.Split(";"c)
@@ -132,7 +132,7 @@ Public Class UC_Montaj
                         End If
                     Next
                 End While
-                readerLayers.Close()
+                readerTypes.Close()
 
             End Using
 
@@ -271,7 +271,7 @@ Public Class UC_Montaj
             Filtr.Text = "Фильтр"
             Filtr.ForeColor = Color.White
             Filtr.Location = New Point(0, 38)
-            AddHandler Filtr.CheckedChanged, AddressOf Button_CheckedChanged
+            AddHandler Filtr.CheckedChanged, AddressOf Filtr_CheckedChanged
 
             ' Добавляем Filtr внутрь GroupBox
             groupBoxes(i).Controls.Add(Filtr)
@@ -320,7 +320,7 @@ Public Class UC_Montaj
     End Sub
 
     'Фильтрация компоновки с указанием минимального и максимального диаметра
-    Private Sub Button_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Filtr_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim Filter As CheckBox = CType(sender, CheckBox)
         ' The check box is named with the "lblFiltr" prefix, and this parse works only while both
         ' places use that same text.
@@ -354,7 +354,6 @@ Public Class UC_Montaj
         'Получаем ссылку на комбо бокс и изменяем текст соответствующего лабела
         Dim cmb As ComboBox = CType(groupBoxes(groupBoxNumber).Controls("cmbGroup" + groupBoxNumber.ToString()), ComboBox)
         Dim lbl As Label = CType(groupBoxes(groupBoxNumber).Controls("lblGroup" + groupBoxNumber.ToString()), Label)
-        Dim xNaimId As Integer = 0
         'Проверяем что бы имелся выбранный элемент, по нажатию кнопки выполняется вставка блока
         If cmb.SelectedItem IsNot Nothing Then
             'получаем настройки вставки блоков для данной группы
@@ -578,19 +577,17 @@ Public Class UC_Montaj
                     row.Cells(colSind.Index).Value = insertInd
 
                     Dim valueParameters As New List(Of String)
-                    Dim columns As New List(Of String)
                     commandUzel.Parameters.Clear()
 
                     For i As Integer = 0 To grdStable.ColumnCount - 1
 
                         Dim paramName As String = "@p" & i
-                        valueParameters.Add(paramName)
-                        columns.Add(paramName) ' Здесь предполагается, что grid содержит данные, которые соответствуют колонкам БД
+                        valueParameters.Add(paramName) ' Здесь предполагается, что grid содержит данные, которые соответствуют колонкам БД
                         commandUzel.Parameters.AddWithValue(paramName, If(row.Cells(i).Value, DBNull.Value))
                     Next
 
                     ' Строим SQL запросы динамически
-                    Dim valuesString As String = String.Join(",", columns)
+                    Dim valuesString As String = String.Join(",", valueParameters)
                     ' SQL column names are the grid column names with "colS" removed, e.g. colSA1
                     ' becomes A1 and colSind becomes ind. Every grdStable column, colSid included,
                     ' needs a uzel column of that name.
@@ -723,13 +720,13 @@ Public Class UC_Montaj
         'Удаляем из Базы Данных 
 
         ' Строка подключения к базе данных
-        Dim dbPathForQuery As String = $"Data Source={dbPath};Version=3;"
+        Dim connectionString As String = $"Data Source={dbPath};Version=3;"
 
         ' SQL код для удаления строки выбранного id
         Dim sqlQuery = "DELETE FROM elements WHERE id = @id"
 
         Try
-            Using connection As New SQLiteConnection(dbPathForQuery)
+            Using connection As New SQLiteConnection(connectionString)
 
                 connection.Open()
 
@@ -815,11 +812,11 @@ Public Class UC_Montaj
         End If
     End Sub
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles tsRead.Click
+    Private Sub tsRead_Click(sender As Object, e As EventArgs) Handles tsRead.Click
         CadModul.ListSelectedBlockNames(grdStable)
     End Sub
 
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles tsWrite.Click
+    Private Sub tsWrite_Click(sender As Object, e As EventArgs) Handles tsWrite.Click
         CadModul.InsertBlocksFromGrid(grdStable)
     End Sub
 
@@ -982,9 +979,9 @@ Public Class UC_Montaj
                 'Загружаем в таблицы, но так, что бы заголовки не были перезагружены
                 For Each row As DataRow In table.Rows
                     ' Берём значения ячеек строки таблицы
-                    Dim значения As Object() = row.ItemArray
+                    Dim values As Object() = row.ItemArray
                     ' Добавляем строку в таблицу
-                    grdStable.Rows.Add(значения)
+                    grdStable.Rows.Add(values)
                 Next
 
                 ' Для работы с картинкой 
@@ -1042,7 +1039,7 @@ Public Class UC_Montaj
             Dim row As DataGridViewRow = grdStable.Rows(grdStable.CurrentCell.RowIndex)
 
             ' Получаем ID строки и название SQL-колонки, к которой принадлежит измененная ячейка
-            Dim columnName As Object = row.Cells("colSid").Value
+            Dim rowId As Object = row.Cells("colSid").Value
             ' The SQL column is the edited grid column name without "colS", written straight into
             ' the statement text. It only works while grid column names match uzel columns.
             Dim columnNameSQL As String = Replace(grdStable.Columns(grdStable.CurrentCell.ColumnIndex).Name, "colS", "")
@@ -1051,7 +1048,7 @@ Public Class UC_Montaj
             Dim newValue As Object = If(onMono AndAlso e.RowIndex = grdStable.NewRowIndex, newRowValue, grdStable.CurrentCell.Value)
 
             ' Проверяем, существует ли Id в строке или нет
-            If (columnName Is Nothing OrElse DBNull.Value.Equals(columnName)) OrElse columnName.ToString = "" Then
+            If (rowId Is Nothing OrElse DBNull.Value.Equals(rowId)) OrElse rowId.ToString = "" Then
                 ' Id в строке пуста, поэтому вставляем новую запись в БД
 
                 ' Начало SQL-запроса на вставку новой записи
@@ -1093,7 +1090,7 @@ Public Class UC_Montaj
                 ' Добавляем параметры SQL-запроса
                 command.Parameters.AddWithValue("@val", newValue)
                 ' A row that already has an id gets only the edited column updated.
-                command.Parameters.AddWithValue("@id", Convert.ToInt32(columnName))
+                command.Parameters.AddWithValue("@id", Convert.ToInt32(rowId))
 
                 command.ExecuteNonQuery()
             End If
@@ -1119,11 +1116,11 @@ Public Class UC_Montaj
             Dim row As DataGridViewRow = e.Row
 
             ' Получаем ID удаляемой строки
-            Dim columnName As Object = row.Cells("colSid").Value
+            Dim rowId As Object = row.Cells("colSid").Value
 
             ' The row is removed from uzel as soon as the grid deletes it; tsSave is not involved.
             Dim command As New SQLiteCommand("DELETE FROM uzel WHERE id = @id", connection)
-            command.Parameters.AddWithValue("@id", columnName)
+            command.Parameters.AddWithValue("@id", rowId)
             command.ExecuteNonQuery()
 
             'Фиксация транзакции
@@ -1300,7 +1297,7 @@ Public Class UC_Montaj
             ' Получаем строку, содержащую UzelID
             Dim row As DataGridViewRow = grdStable.Rows(grdStable.CurrentCell.RowIndex)
             ' Получаем название ID строки 
-            Dim columnName As Object = row.Cells("colSid").Value
+            Dim rowId As Object = row.Cells("colSid").Value
 
             ' The code uses the returned list as 0 name, 1 designation, 2 mass, 3 unit, 4
             ' diameter, and the parameters below follow that order.
@@ -1313,7 +1310,7 @@ Public Class UC_Montaj
             command.Parameters.AddWithValue("@mass", dbList(2))
             command.Parameters.AddWithValue("@izm", dbList(3))
             command.Parameters.AddWithValue("@diam", dbList(4))
-            command.Parameters.AddWithValue("@id", Convert.ToInt32(columnName))
+            command.Parameters.AddWithValue("@id", Convert.ToInt32(rowId))
 
             command.ExecuteNonQuery()
 
