@@ -1,11 +1,8 @@
 Imports System.Windows.Forms
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
-Imports Autodesk.AutoCAD.DatabaseServices.TransactionManager
 Imports Autodesk.AutoCAD.DatabaseServices
-Imports Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection
 Imports Autodesk.AutoCAD.Runtime
-Imports Autodesk.AutoCAD.DatabaseServices.DynamicBlockReferenceProperty
 Imports Autodesk.AutoCAD.Geometry
 Module CadModul
     ''' <summary>

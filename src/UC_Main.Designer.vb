@@ -2,7 +2,7 @@
 Partial Class UC_Main
     Inherits System.Windows.Forms.UserControl
 
-    'UserControl1 overrides dispose to clean up the component list.
+    'UC_Main overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
