@@ -1073,9 +1073,9 @@ Public Class UC_Montaj
                 grdStable.Rows.Clear()
 
                 'Загружаем в таблицы, но так , что бы заголовки не были перезагружены
-                For Each row2 As DataRow In table.Rows
+                For Each tableRow As DataRow In table.Rows
                     ' Берём значения ячеек строки таблицы
-                    Dim values As Object() = row2.ItemArray
+                    Dim values As Object() = tableRow.ItemArray
                     ' Добавляем строку в таблицу
                     grdStable.Rows.Add(values)
                 Next
@@ -1326,9 +1326,9 @@ Public Class UC_Montaj
             grdStable.Rows.Clear()
 
             'Загружаем в таблицы, но так, что бы заголовки не были перезагружены
-            For Each row2 As DataRow In table.Rows
+            For Each tableRow As DataRow In table.Rows
                 ' Берём значения ячеек строки таблицы
-                Dim values As Object() = row2.ItemArray
+                Dim values As Object() = tableRow.ItemArray
                 ' Добавляем строку в таблицу
                 grdStable.Rows.Add(values)
             Next
